@@ -1,0 +1,5 @@
+Namespace TIC
+Public Class vellatixAssemblyInfo
+    Public Const COPYRIGHT_YEAR As String = " (2011)"
+End Class
+End Namespace
