@@ -22,9 +22,9 @@ Partial Class frmImageDownloadRange
     Friend WithEvents radSelectCurrent As System.Windows.Forms.RadioButton
     Friend WithEvents radSelectRange As System.Windows.Forms.RadioButton
     Friend WithEvents lblRange As System.Windows.Forms.Label
-    Friend WithEvents numImageSelectionCurrent As RallerexControlLibrary.NoCtxMnuUpDown
-    Friend WithEvents numImageSelectionStart As RallerexControlLibrary.NoCtxMnuUpDown
-    Friend WithEvents numImageSelectionEnd As RallerexControlLibrary.NoCtxMnuUpDown
+    Friend WithEvents numImageSelectionCurrent As TicControlLibrary.NoCtxMnuUpDown
+    Friend WithEvents numImageSelectionStart As TicControlLibrary.NoCtxMnuUpDown
+    Friend WithEvents numImageSelectionEnd As TicControlLibrary.NoCtxMnuUpDown
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -37,9 +37,9 @@ Partial Class frmImageDownloadRange
         Me.radSelectCurrent = New System.Windows.Forms.RadioButton
         Me.radSelectRange = New System.Windows.Forms.RadioButton
         Me.lblRange = New System.Windows.Forms.Label
-        Me.numImageSelectionCurrent = New RallerexControlLibrary.NoCtxMnuUpDown
-        Me.numImageSelectionStart = New RallerexControlLibrary.NoCtxMnuUpDown
-        Me.numImageSelectionEnd = New RallerexControlLibrary.NoCtxMnuUpDown
+        Me.numImageSelectionCurrent = New TicControlLibrary.NoCtxMnuUpDown
+        Me.numImageSelectionStart = New TicControlLibrary.NoCtxMnuUpDown
+        Me.numImageSelectionEnd = New TicControlLibrary.NoCtxMnuUpDown
         CType(Me.numImageSelectionCurrent, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.numImageSelectionStart, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.numImageSelectionEnd, System.ComponentModel.ISupportInitialize).BeginInit()

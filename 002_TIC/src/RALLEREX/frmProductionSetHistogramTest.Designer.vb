@@ -19,25 +19,25 @@ Partial Class frmProductionSetHistogramTest
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmProductionSetHistogramTest))
-        Me.VoltageSpinner13 = New RallerexControlLibrary.VoltageSpinner(Me.components)
-        Me.VoltageSpinner14 = New RallerexControlLibrary.VoltageSpinner(Me.components)
+        Me.VoltageSpinner13 = New TicControlLibrary.VoltageSpinner(Me.components)
+        Me.VoltageSpinner14 = New TicControlLibrary.VoltageSpinner(Me.components)
         Me.lblCurrentMode = New System.Windows.Forms.Label()
         Me.grpCalVolts = New System.Windows.Forms.GroupBox()
         Me.grpInt = New System.Windows.Forms.GroupBox()
         Me.cmbGain = New System.Windows.Forms.ComboBox()
         Me.optCalIntShort = New System.Windows.Forms.RadioButton()
         Me.optCalIntLong = New System.Windows.Forms.RadioButton()
-        Me.numPeltier_set_point = New RallerexControlLibrary.VoltageTracker()
-        Me.VoltageSpinner1 = New RallerexControlLibrary.VoltageSpinner(Me.components)
-        Me.SkimMode = New RallerexControlLibrary.VoltageTracker()
-        Me.VoltageSpinner2 = New RallerexControlLibrary.VoltageSpinner(Me.components)
-        Me.FidMode = New RallerexControlLibrary.VoltageTracker()
-        Me.VoltageSpinner3 = New RallerexControlLibrary.VoltageSpinner(Me.components)
+        Me.numPeltier_set_point = New TicControlLibrary.VoltageTracker()
+        Me.VoltageSpinner1 = New TicControlLibrary.VoltageSpinner(Me.components)
+        Me.SkimMode = New TicControlLibrary.VoltageTracker()
+        Me.VoltageSpinner2 = New TicControlLibrary.VoltageSpinner(Me.components)
+        Me.FidMode = New TicControlLibrary.VoltageTracker()
+        Me.VoltageSpinner3 = New TicControlLibrary.VoltageSpinner(Me.components)
         Me.Label17 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.btnCalibVoltsWrite = New RallerexControlLibrary.RallerexButton()
-        Me.btnClose = New RallerexControlLibrary.RallerexButton()
+        Me.btnCalibVoltsWrite = New TicControlLibrary.TicButton()
+        Me.btnClose = New TicControlLibrary.TicButton()
         CType(Me.VoltageSpinner13, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.VoltageSpinner14, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.grpCalVolts.SuspendLayout()
@@ -328,24 +328,24 @@ Partial Class frmProductionSetHistogramTest
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents VoltageSpinner13 As RallerexControlLibrary.VoltageSpinner
-    Friend WithEvents VoltageSpinner14 As RallerexControlLibrary.VoltageSpinner
+    Friend WithEvents VoltageSpinner13 As TicControlLibrary.VoltageSpinner
+    Friend WithEvents VoltageSpinner14 As TicControlLibrary.VoltageSpinner
     Friend WithEvents lblCurrentMode As System.Windows.Forms.Label
     Friend WithEvents grpCalVolts As System.Windows.Forms.GroupBox
     Friend WithEvents grpInt As System.Windows.Forms.GroupBox
     Friend WithEvents optCalIntShort As System.Windows.Forms.RadioButton
     Friend WithEvents optCalIntLong As System.Windows.Forms.RadioButton
-    Friend WithEvents numPeltier_set_point As RallerexControlLibrary.VoltageTracker
-    Friend WithEvents VoltageSpinner1 As RallerexControlLibrary.VoltageSpinner
-    Friend WithEvents VoltageSpinner2 As RallerexControlLibrary.VoltageSpinner
-    Friend WithEvents VoltageSpinner3 As RallerexControlLibrary.VoltageSpinner
+    Friend WithEvents numPeltier_set_point As TicControlLibrary.VoltageTracker
+    Friend WithEvents VoltageSpinner1 As TicControlLibrary.VoltageSpinner
+    Friend WithEvents VoltageSpinner2 As TicControlLibrary.VoltageSpinner
+    Friend WithEvents VoltageSpinner3 As TicControlLibrary.VoltageSpinner
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents btnCalibVoltsWrite As RallerexControlLibrary.RallerexButton
-    Friend WithEvents FidMode As RallerexControlLibrary.VoltageTracker
-    Friend WithEvents SkimMode As RallerexControlLibrary.VoltageTracker
-    Friend WithEvents btnClose As RallerexControlLibrary.RallerexButton
+    Friend WithEvents btnCalibVoltsWrite As TicControlLibrary.TicButton
+    Friend WithEvents FidMode As TicControlLibrary.VoltageTracker
+    Friend WithEvents SkimMode As TicControlLibrary.VoltageTracker
+    Friend WithEvents btnClose As TicControlLibrary.TicButton
     Friend WithEvents cmbGain As System.Windows.Forms.ComboBox
 #End Region
 

@@ -19,7 +19,7 @@ Public Class frmProductionSetHistogramTest
 
         mode = New ModeParameters
 
-        If Utilities.RallerexBuild.Config.model = "P7150" Or Utilities.RallerexBuild.Config.model = "P7050" Or Utilities.RallerexBuild.Config.model = "P7040" Then
+        If Utilities.TicBuild.Config.model = "P7150" Or Utilities.TicBuild.Config.model = "P7050" Or Utilities.TicBuild.Config.model = "P7040" Then
             grpInt.Text = "Gain"
             'Change the Long and Short options to pget gain
             optCalIntShort.Visible = False
@@ -141,32 +141,32 @@ Public Class frmProductionSetHistogramTest
                 Cursor.Current = Cursors.WaitCursor
 
                 'write back sats
-                Notify.RallerexCmdObj.setBiasLevels(mode.Vfid_mode0, mode.Vskimming_mode0, mode.Peltier_set_point)
+                Notify.TicCmdObj.setBiasLevels(mode.Vfid_mode0, mode.Vskimming_mode0, mode.Peltier_set_point)
 
                 PopupMsgBox("Writing Back Biases", 1000)
 
 
-                Dim stat As RallerexBuildStatus
+                Dim stat As TicBuildStatus
 
 
                 ' The build status is read so that DSP polling and auto reset are passed back
                 ' unchanged while only auto sensitivity is turned off.
-                stat = Notify.RallerexCmdObj.getBuildStatus
+                stat = Notify.TicCmdObj.getBuildStatus
 
                 'switch off auto sens
-                Notify.RallerexCmdObj.setAutoSensitivity(False, stat.DspPollingActive, stat.DspAutoReset)
-                Notify.RallerexCmdObj.setSensitivityModeStatus(False)
+                Notify.TicCmdObj.setAutoSensitivity(False, stat.DspPollingActive, stat.DspAutoReset)
+                Notify.TicCmdObj.setSensitivityModeStatus(False)
 
                 PopupMsgBox("Auto Sensitivity Switched Off", 1000)
 
 
                 'switch off GMD
-                Notify.RallerexCmdObj.setDynamicCalOn(False)
+                Notify.TicCmdObj.setDynamicCalOn(False)
 
                 PopupMsgBox("Dynamic Calibration Switched Off", 1000)
 
                 'save
-                Notify.RallerexCmdObj.saveCurrentSettings()
+                Notify.TicCmdObj.saveCurrentSettings()
 
 
                 Return True
@@ -206,7 +206,7 @@ Public Class frmProductionSetHistogramTest
 
             ' On these three models integration time is replaced by gain, matching the controls
             ' set up in New.
-            If Utilities.RallerexBuild.Config.model <> "P7150" And Utilities.RallerexBuild.Config.model <> "P7050" And Utilities.RallerexBuild.Config.model <> "P7040" Then
+            If Utilities.TicBuild.Config.model <> "P7150" And Utilities.TicBuild.Config.model <> "P7050" And Utilities.TicBuild.Config.model <> "P7040" Then
                 tlg = mode.Long_integration_mode_0
             Else
                 tgain = commonC.getGain(0)
@@ -217,7 +217,7 @@ Public Class frmProductionSetHistogramTest
             FidMode.Counts = mode.Vfid_mode1
             SkimMode.Counts = mode.Vskimming_mode1
 
-            If Utilities.RallerexBuild.Config.model <> "P7150" And Utilities.RallerexBuild.Config.model <> "P7050" And Utilities.RallerexBuild.Config.model <> "P7040" Then
+            If Utilities.TicBuild.Config.model <> "P7150" And Utilities.TicBuild.Config.model <> "P7050" And Utilities.TicBuild.Config.model <> "P7040" Then
                 tlg = mode.Long_integration_mode_1
             Else
                 tgain = commonC.getGain(1)
@@ -228,7 +228,7 @@ Public Class frmProductionSetHistogramTest
             FidMode.Counts = mode.Vfid_mode2
             SkimMode.Counts = mode.Vskimming_mode2
 
-            If Utilities.RallerexBuild.Config.model <> "P7150" And Utilities.RallerexBuild.Config.model <> "P7050" And Utilities.RallerexBuild.Config.model <> "P7040" Then
+            If Utilities.TicBuild.Config.model <> "P7150" And Utilities.TicBuild.Config.model <> "P7050" And Utilities.TicBuild.Config.model <> "P7040" Then
                 tlg = mode.Long_integration_mode_2
             Else
                 tgain = commonC.getGain(2)
@@ -237,7 +237,7 @@ Public Class frmProductionSetHistogramTest
 
         End If
 
-        If Utilities.RallerexBuild.Config.model <> "P7150" And Utilities.RallerexBuild.Config.model <> "P7050" And Utilities.RallerexBuild.Config.model <> "P7040" Then
+        If Utilities.TicBuild.Config.model <> "P7150" And Utilities.TicBuild.Config.model <> "P7050" And Utilities.TicBuild.Config.model <> "P7040" Then
             If tlg = True Then
                 optCalIntLong.Checked = True
             Else
@@ -285,18 +285,18 @@ Public Class frmProductionSetHistogramTest
         Dim commonC As New commonCalls
 
         If display = True Then
-            If Utilities.RallerexBuild.Config.model = "P7150" Or Utilities.RallerexBuild.Config.model = "P7050" Or Utilities.RallerexBuild.Config.model = "P7040" Then
+            If Utilities.TicBuild.Config.model = "P7150" Or Utilities.TicBuild.Config.model = "P7050" Or Utilities.TicBuild.Config.model = "P7040" Then
                 ' On these models the histogram limits are set to 1000 and 3200 before it is
                 ' shown.
                 commonC.setHistogramLimits(1000, 3200)
             End If
 
-            Notify.RallerexCmdObj.histogram(True, True)
+            Notify.TicCmdObj.histogram(True, True)
 
         Else
 
             'remove histogram'
-            Notify.RallerexCmdObj.histogram(False, True)
+            Notify.TicCmdObj.histogram(False, True)
 
         End If
 
@@ -313,12 +313,12 @@ Public Class frmProductionSetHistogramTest
     Private Sub applyCalSettings()
 
         'write bias volts to the camera
-        Notify.RallerexCmdObj.setBiasLevels(FidMode.Counts, SkimMode.Counts, numPeltier_set_point.Counts)
+        Notify.TicCmdObj.setBiasLevels(FidMode.Counts, SkimMode.Counts, numPeltier_set_point.Counts)
 
     End Sub
     Private Sub setCameraMode(ByVal mode As Integer)
 
-        Notify.RallerexCmdObj.setCameraMode(mode)
+        Notify.TicCmdObj.setCameraMode(mode)
 
     End Sub
     Public WriteOnly Property selectCalibrationMode() As Object

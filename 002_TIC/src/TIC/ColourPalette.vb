@@ -37,7 +37,7 @@ Partial Public Class ColourPalette
     ''' <summary>
     ''' getColourThemeString dereferences this, so it must be assigned before that method is called.
     ''' </summary>
-    Private LocRM As System.Resources.ResourceManager
+    Private LocRM As New System.Resources.ResourceManager("TIC.LanguageStrings", GetType(gui).Assembly)
     ''' <summary>
     ''' Each resource key is "COLOUR_THEME." followed by the enum member name, so renaming a member
     ''' means renaming its resource too. A value outside the enum matches no Case and returns

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Collections
 Imports System.Windows.Forms
 Imports UsbRegistration
-Imports TicThreading
+Imports System.ComponentModel
 Imports System
 Imports System.Globalization
 

@@ -133,7 +133,7 @@ Public Class TicImageHeader
 
             Try
                 'for cursor against image pointer during camera comms, 21 10 09 
-                Cursor.Current = Cursors.WaitCursor
+                System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
                 'get the ambient sensor status from the camera. But first check if the camera supports a customer display settings
                 'block otherwise use the 'factory' boolean values 
@@ -151,10 +151,10 @@ Public Class TicImageHeader
                 'get the factory settings
                 customerSettings = Notify.TicCmdObj.getDisplaySettings(False)
                 m_factory_ambient_present = customerSettings.AmbientSensor
-                Cursor.Current = Cursors.Default
+                System.Windows.Forms.Cursor.Current = Cursors.Default
 
             Catch ex As SiLabsException
-                Cursor.Current = Cursors.Default
+                System.Windows.Forms.Cursor.Current = Cursors.Default
 
                 ' communication error. 
                 MsgBox(ex.ToString(), MsgBoxStyle.Exclamation, "Error")

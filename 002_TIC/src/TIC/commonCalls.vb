@@ -26,7 +26,7 @@ Public Class commonCalls
         Dim getModeArrayList As ArrayList
 
         Try
-            Cursor.Current = Cursors.WaitCursor
+            System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             getModeArrayList = New ArrayList()
             getModeArrayList.Clear()
             ' The list must hold at least 11 items. A shorter list throws, which lands in the
@@ -58,7 +58,7 @@ Public Class commonCalls
             ' No Return runs on this path, so the caller receives Nothing.
             MsgBox("Failed to read data")
         Finally
-            Cursor.Current = Cursors.Default
+            System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
     End Function
 

@@ -67,8 +67,8 @@ Public Class frmDSPupgrade
     End Sub
 
 #Region " Form worker thread objects "
-    Private WithEvents threadValidateDspImageFile As TicThreading.BackgroundWorker
-    Private WithEvents threadSendDspImage As TicThreading.BackgroundWorker
+    Private WithEvents threadValidateDspImageFile As System.ComponentModel.BackgroundWorker
+    Private WithEvents threadSendDspImage As System.ComponentModel.BackgroundWorker
 #End Region
 
 #Region " Form Routines "
@@ -141,18 +141,18 @@ Public Class frmDSPupgrade
     ''' </summary>
     Public Sub startThreadSendDspImage()
         If threadSendDspImage Is Nothing Then
-            threadSendDspImage = New TicThreading.BackgroundWorker
+            threadSendDspImage = New System.ComponentModel.BackgroundWorker
             threadSendDspImage.WorkerReportsProgress = False
             threadSendDspImage.WorkerSupportsCancellation = True
         End If
         threadSendDspImage.RunWorkerAsync()
     End Sub
 
-    Private Sub treadSendDspImageDoWork(ByVal sender As Object, ByVal e As TicThreading.DoWorkEventArgs) Handles threadSendDspImage.DoWork
+    Private Sub treadSendDspImageDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadSendDspImage.DoWork
         SendDSPImage(m_dspImage)
     End Sub
 
-    Private Sub treadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As TicThreading.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
+    Private Sub treadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
 
         If (Not e.Error Is Nothing) Then
             ' An error occured on the send thread
@@ -169,18 +169,18 @@ Public Class frmDSPupgrade
 
     Public Sub startThreadValidateDspImageFile()
         If threadValidateDspImageFile Is Nothing Then
-            threadValidateDspImageFile = New TicThreading.BackgroundWorker
+            threadValidateDspImageFile = New System.ComponentModel.BackgroundWorker
             threadValidateDspImageFile.WorkerReportsProgress = False
             threadValidateDspImageFile.WorkerSupportsCancellation = True
         End If
         threadValidateDspImageFile.RunWorkerAsync()
     End Sub
 
-    Private Sub threadValidateDspImageFileDoWork(ByVal sender As Object, ByVal e As TicThreading.DoWorkEventArgs) Handles threadValidateDspImageFile.DoWork
+    Private Sub threadValidateDspImageFileDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadValidateDspImageFile.DoWork
         validateFile(m_DspImageFileName)
     End Sub
 
-    Private Sub threadValidateDspImageFileRunWorkerCompleted(ByVal sender As Object, ByVal e As TicThreading.RunWorkerCompletedEventArgs) Handles threadValidateDspImageFile.RunWorkerCompleted
+    Private Sub threadValidateDspImageFileRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadValidateDspImageFile.RunWorkerCompleted
         If (Not e.Error Is Nothing) Then
             ' An error occured on the validation thread
             MessageBox.Show(e.Error.Message)

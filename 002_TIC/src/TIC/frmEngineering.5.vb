@@ -68,9 +68,9 @@ Partial Public Class frmEngineering
 		' integration radio buttons for modes 0 to 3. The write handler branches on the same model
 		' list, so the two must stay in step.
 		If (TicBuild.Config.model = "P7150" Or TicBuild.Config.model = "P7050" Or TicBuild.Config.model = "P7040") Then
-			cmbGainMode0ModesTab.Text = getGain(0)
-			cmbGainMode1ModesTab.Text = getGain(1)
-			cmbGainMode2ModesTab.Text = getGain(2)
+			cmbGainMode0ModesTab.Text = common.getGain(0)
+			cmbGainMode1ModesTab.Text = common.getGain(1)
+			cmbGainMode2ModesTab.Text = common.getGain(2)
 		Else
 			If (modeParams.Long_integration_mode_0 = True) Then
 				rdLong_int_mode_0.Checked = True
@@ -193,7 +193,7 @@ Partial Public Class frmEngineering
 					' lookup, see only the values for the mode just requested.
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(0, datacvtStates)
-					GainReg = getFpgaRegB(datacvtStates, cmbGainMode0ModesTab.Text)
+					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode0ModesTab.Text)
 					' Packs two read-back words into one integer, element 5 in the high 16 bits
 					' and element 6 in the low 16 bits. For example, 0x0001 and 0x0200 give
 					' 0x00010200. Only mode 0's values are read for this, and the result is
@@ -206,11 +206,11 @@ Partial Public Class frmEngineering
 					Notify.TicCmdObj.setModeSettings(0, FidMode0.Counts, SkimMode0.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(1, datacvtStates)
-					GainReg = getFpgaRegB(datacvtStates, cmbGainMode1ModesTab.Text)
+					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode1ModesTab.Text)
 					Notify.TicCmdObj.setModeSettings(1, FidMode1.Counts, SkimMode1.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(2, datacvtStates)
-					GainReg = getFpgaRegB(datacvtStates, cmbGainMode2ModesTab.Text)
+					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode2ModesTab.Text)
 					Notify.TicCmdObj.setModeSettings(2, FidMode2.Counts, SkimMode2.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
 				End If
 

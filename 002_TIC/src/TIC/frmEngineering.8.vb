@@ -2,7 +2,7 @@
 
 Imports System.Text
 Imports System.Threading
-Imports TicThreading
+Imports System.ComponentModel
 Imports Utilities
 Imports TicControlLibrary
 

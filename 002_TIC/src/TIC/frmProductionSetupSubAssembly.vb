@@ -457,12 +457,12 @@ Public Class frmProductionSetupSubAssembly
         Try
             'Splash check
             If (Not (Config.model = "P7130CUSTOM")) Then
-                customSplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp")       'Get the splash
+                customSplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp"))       'Get the splash
 
             Else
                 'Better to be safe
                 If (Not (Config.customSplashScreenPath = "")) Then
-                    customSplash = System.Drawing.Bitmap.FromFile(Config.customSplashScreenPath)                'Get the splash
+                    customSplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(Config.customSplashScreenPath))                'Get the splash
                 Else
                     customSplash = Nothing
                 End If
@@ -471,16 +471,16 @@ Public Class frmProductionSetupSubAssembly
 
             ' Models not listed fall back to CustomSplash.bmp as the default image.
             If (Config.model = "P7130") Or (Config.model = "P7130CUSTOM") Then
-                subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\DefaultSplash_HR320.bmp")
+                subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\DefaultSplash_HR320.bmp"))
             ElseIf (Config.model = "P7150") Then
-                subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\DefaultSplash_320TECless.bmp")
+                subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\DefaultSplash_320TECless.bmp"))
             ElseIf (Config.model = "P7050") Or (Config.model = "P7040") Then
-                subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\DefaultSplash_TL160.bmp")
+                subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\DefaultSplash_TL160.bmp"))
             ElseIf (Config.model = "P7225") Or (Config.model = "P7250") Then
-                subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\DefaultSplash_SC.bmp")
+                subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\DefaultSplash_SC.bmp"))
             ElseIf (Config.model = "P7109") Then
-                subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp")
-            Else : subAssemblySplash = System.Drawing.Bitmap.FromFile(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp") 'set to a default to eliminate build error
+                subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp"))
+            Else : subAssemblySplash = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(gui.WorkingDir & "\Production\Splash\CustomSplash.bmp")) 'set to a default to eliminate build error
             End If
 
 

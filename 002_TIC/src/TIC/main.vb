@@ -57,7 +57,7 @@ Module main
         reNameForm.lblProjectBuild.Text = "FIRE_viewer.exe"
 
         ProjectFileName = Application.ExecutablePath
-        ProjectFileName = ProjectFileName.Substring(ProjectFileName.LastIndexOf("\") + 1)
+        ProjectFileName = ProjectFileName.Substring(ProjectFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
         ' The comparison is case-sensitive, so a name that differs only in case still opens the
         ' rename dialog.
         If ProjectFileName <> reNameForm.lblProjectBuild.Text Then
