@@ -295,8 +295,8 @@ Public Class TicImage
 
         ' Example: "C:\pics\img01.bmp" gives "img01". The last four characters are always cut, so
         ' a name with no extension or a longer extension loses real characters. A path with no
-        ' backslash comes back unchanged.
-        l_LastSlashPos = InStrRev(FullPath, "\")        'Locate the last back slash in the full path
+        ' slash comes back unchanged.
+        l_LastSlashPos = InStrRev(FullPath.Replace("/", "\"), "\")        'Locate the last slash in the full path
 
         'InStrRev return value starts from 1 while the index position starts from 0.
         '"InsStrRev" differs from that of the "index value"  

@@ -122,7 +122,10 @@ Public Class gui
 
     Private Sub gui_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         notifier = New Notify()
+        ' Showing runs Notify's Load, which puts the tray menu on its icon; the form itself stays
+        ' hidden.
         notifier.Show()
+        notifier.Hide()
         notifier.connect(False)
         If splash IsNot Nothing Then
             splash.mainGuiReady()

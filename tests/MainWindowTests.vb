@@ -1,0 +1,203 @@
+Imports System.IO
+Imports TIC
+
+''' <summary>
+''' The main window's image jobs, through gui and its ThumbnailPanel as the program joins them,
+''' with the stand-in camera for downloads and .tic files made by TicImage.save.
+''' </summary>
+Public Class MainWindowTests
+
+    Private Shared Function mainWindow() As gui
+        GuiFactory.getInstance().Show()
+        Application.DoEvents()
+        Return GuiFactory.getInstance()
+    End Function
+
+    Private Shared Function menuItem(ByVal items As Menu.MenuItemCollection, ByVal text As String) As MenuItem
+        For Each item As MenuItem In items
+            If item.Text.Replace("&", "") = text Then Return item
+            Dim found As MenuItem = menuItem(item.MenuItems, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub clickMenu(ByVal text As String)
+        menuItem(mainWindow().Menu.MenuItems, text).PerformClick()
+    End Sub
+
+    Private Shared Function thumbnails() As List(Of ImageThumbnail)
+        Dim list As New List(Of ImageThumbnail)
+        For Each pic As ImageThumbnail In mainWindow().getThumbPanel().Controls
+            list.Add(pic)
+        Next
+        Return list
+    End Function
+
+    Private Shared Sub waitFor(ByVal done As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(30)
+        While Not done() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(done())
+    End Sub
+
+    ''' <summary>
+    ''' A camera picture as the camera sends it: header with the BCD date and time and the spot
+    ''' temperature, then temperature and picture bytes interleaved.
+    ''' </summary>
+    Private Shared Function cameraPicture(ByVal day As Integer, ByVal hour As Integer, ByVal spot As Integer) As TicImage
+        Dim payload As New ArrayList
+        For i As Integer = 0 To 36 + 2 * 76800 - 1
+            payload.Add(CByte(IIf(i >= 36, (i \ 2) Mod 256, 0)))
+        Next
+        payload(17) = CByte(&H26)
+        payload(18) = CByte(&H11)
+        payload(19) = CByte((day \ 10) * 16 + day Mod 10)
+        payload(21) = CByte((hour \ 10) * 16 + hour Mod 10)
+        payload(31) = CByte(spot)
+        Return New TicImage(payload)
+    End Function
+
+    Private Shared Function savedPicture(ByVal folder As String, ByVal name As String, ByVal day As Integer, ByVal hour As Integer) As String
+        Dim file As String = Path.Combine(folder, name & ".tic")
+        cameraPicture(day, hour, 37).save(file)
+        Return file
+    End Function
+
+    Private Shared Function newFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "tic" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    Private Shared Sub clearPanel()
+        clickMenu("Clear")
+        Assert.Empty(thumbnails())
+    End Sub
+
+    <Fact>
+    Public Sub SavedTicFileLoadsWithNameDateAndTemperature()
+        clearPanel()
+        mainWindow().loadTICImage(savedPicture(newFolder(), "scene", 14, 9))
+        Dim pic As ImageThumbnail = Assert.Single(thumbnails())
+        Assert.Equal("scene", pic.getImage().Name)
+        Assert.Contains("14/11/2026 09:", pic.Info)
+        Assert.Contains("37 ", pic.Info)
+        Assert.Equal(76800, pic.getImage().Temperature.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EmptyOrForeignFileIsRefused()
+        Dim folder As String = newFolder()
+        File.WriteAllBytes(Path.Combine(folder, "empty.tic"), New Byte() {})
+        File.WriteAllText(Path.Combine(folder, "notes.tic"), "not a picture")
+        Assert.ThrowsAny(Of Exception)(Sub() mainWindow().loadTICImage(Path.Combine(folder, "empty.tic")))
+        Assert.ThrowsAny(Of Exception)(Sub() mainWindow().loadTICImage(Path.Combine(folder, "notes.tic")))
+    End Sub
+
+    <Fact>
+    Public Sub FolderOpensInDateOrderAndSortKeepsIt()
+        clearPanel()
+        Dim folder As String = newFolder()
+        savedPicture(folder, "a_late", 20, 10)
+        savedPicture(folder, "b_early", 3, 8)
+        savedPicture(folder, "c_middle", 11, 23)
+        Dim formatOK As Boolean
+        Assert.Equal(3, mainWindow().getThumbPanel().createFromFolder(folder, formatOK))
+        Assert.True(formatOK)
+        Assert.Equal({"b_early", "c_middle", "a_late"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
+        mainWindow().loadTICImage(savedPicture(folder, "d_first", 1, 0))
+        clickMenu("Sort chronologically")
+        Assert.Equal("d_first", thumbnails()(0).getImage().Name)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSelectedOrUnselectedThenClear()
+        clearPanel()
+        Dim folder As String = newFolder()
+        For day As Integer = 1 To 4
+            mainWindow().loadTICImage(savedPicture(folder, "p" & day, day, 12))
+        Next
+        thumbnails()(0).Selected = True
+        thumbnails()(2).Selected = True
+        clickMenu("Delete selected")
+        Assert.Equal({"p2", "p4"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
+        thumbnails()(1).Selected = True
+        clickMenu("Delete unselected")
+        Assert.Equal("p4", Assert.Single(thumbnails()).getImage().Name)
+        clearPanel()
+    End Sub
+
+    <Fact>
+    Public Sub PaletteChosenFromTheThumbnailMenuRecoloursThePicture()
+        clearPanel()
+        mainWindow().loadTICImage(savedPicture(newFolder(), "colour", 5, 5))
+        Dim pic As ImageThumbnail = thumbnails()(0)
+        Dim menu As ThumbMenu = CType(pic.ContextMenu, ThumbMenu)
+        pic.Selected = True
+        menuItem(menu.MenuItems, New ColourPalette().getColourThemeString(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT)).PerformClick()
+        Assert.Equal(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT, pic.getImage().Palette)
+        Dim saved As String = Path.Combine(newFolder(), "colour.tic")
+        pic.getImage().save(saved)
+        Assert.Equal(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT, New TicImage(saved).Palette)
+    End Sub
+
+    <Fact>
+    Public Sub CurrentPictureDownloadsFromTheCamera()
+        clearPanel()
+        Dim before As Integer = Notify.TicCmdObj.getnumPics()
+        Assert.True(before >= 1)
+        clickMenu("Get current image")
+        waitFor(Function() thumbnails().Count = 1 AndAlso Not mainWindow().getProgressBar().Visible)
+        Dim pic As ImageThumbnail = thumbnails()(0)
+        Assert.Equal("Camera Location 1", pic.getImage().Name)
+        Assert.True(pic.getImage().Header.DateYears >= 2000)
+        Assert.Contains(pic.getImage().Header.DateYears.ToString(), pic.Info)
+    End Sub
+
+    <Fact>
+    Public Sub RangeChosenInTheDialogDownloadsEachPicture()
+        clearPanel()
+        Assert.True(Notify.TicCmdObj.getnumPics() >= 2)
+        Dim answered As Boolean = False
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In New ArrayList(Application.OpenForms)
+                                       If TypeOf f Is RALLEREX.frmImageDownloadRange AndAlso f.Visible Then
+                                           f.Invoke(New Action(Sub()
+                                                                   CType(f.Controls.Find("radSelectRange", True)(0), RadioButton).Checked = True
+                                                                   f.Controls.Find("numImageSelectionStart", True)(0).Text = "1"
+                                                                   f.Controls.Find("numImageSelectionEnd", True)(0).Text = "2"
+                                                                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                               End Sub))
+                                           answered = True
+                                           timer.Stop()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        clickMenu("Get images...")
+        waitFor(Function() thumbnails().Count = 2 AndAlso Not mainWindow().getCancelLink().Visible)
+        Assert.True(answered)
+        Assert.Equal({"Camera Location 1", "Camera Location 2"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutCameraTheCameraFeaturesAreOff()
+        Dim getCurrent As MenuItem = menuItem(mainWindow().Menu.MenuItems, "Get current image")
+        Environment.SetEnvironmentVariable("TIC_STUB_NO_CAMERA", "1")
+        Try
+            mainWindow().getNotifier().connect(False)
+            Assert.Equal(ConnectionState.State.disconnected, ConnectionState.CurrentState)
+            Assert.False(getCurrent.Enabled)
+            Assert.False(menuItem(mainWindow().Menu.MenuItems, "Engineering...").Enabled)
+        Finally
+            Environment.SetEnvironmentVariable("TIC_STUB_NO_CAMERA", Nothing)
+        End Try
+        mainWindow().getNotifier().connect(False)
+        Assert.True(getCurrent.Enabled)
+    End Sub
+
+End Class
