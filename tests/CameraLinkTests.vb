@@ -61,7 +61,7 @@ Public Class CameraLinkTests
     <Fact>
     Public Sub PictureDownloadKeepsTheHeaderDate()
         Dim cmd As TicCommands = connect()
-        Assert.True(cmd.getnumPics() >= 1)
+        If cmd.getnumPics() = 0 Then cmd.captureImage()
         Dim packet As New ArrayList
         notifier().USBWrapperObj.writeRead(New ArrayList(New Integer() {7, 1, 0}), packet, 1, True, 38436)
         Dim image As TicImage = cmd.getPicture(1)

@@ -72,6 +72,16 @@ Public Class MainWindowTests
         Return folder
     End Function
 
+    ''' <summary>
+    ''' Earlier tests may have erased the camera's pictures, so it takes new ones as needed.
+    ''' </summary>
+    Private Shared Sub cameraHolds(ByVal pictures As Integer)
+        mainWindow()
+        While Notify.TicCmdObj.getnumPics() < pictures
+            Notify.TicCmdObj.captureImage()
+        End While
+    End Sub
+
     Private Shared Sub clearPanel()
         clickMenu("Clear")
         Assert.Empty(thumbnails())
@@ -147,8 +157,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub CurrentPictureDownloadsFromTheCamera()
         clearPanel()
-        Dim before As Integer = Notify.TicCmdObj.getnumPics()
-        Assert.True(before >= 1)
+        cameraHolds(1)
         clickMenu("Get current image")
         waitFor(Function() thumbnails().Count = 1 AndAlso Not mainWindow().getProgressBar().Visible)
         Dim pic As ImageThumbnail = thumbnails()(0)
@@ -160,7 +169,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub RangeChosenInTheDialogDownloadsEachPicture()
         clearPanel()
-        Assert.True(Notify.TicCmdObj.getnumPics() >= 2)
+        cameraHolds(2)
         Dim answered As Boolean = False
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()

@@ -73,7 +73,7 @@ static void defaults(void)
     uint8_t p0[] = {40, 60, 0x10, 50, 10, 0x03, 0, 2, 0x0C, 0x2F, 3, 10, 30, 30};
     memcpy(&page[0][2], p0, sizeof p0);
     page[1][1] = 110; page[1][2] = 70; page[1][6] = 2; page[1][7] = 1; page[1][8] = 80; page[1][9] = 70;
-    uint8_t mac[6] = {0x00, 0x50, 0xC2, 0x12, 0x34, 0x56}, ip[4] = {169, 254, 10, 50};
+    uint8_t mac[6] = {0x00, 0x50, 0xC2, 0x12, 0x34, 0x56}, ip[4] = {127, 0, 0, 1};
     memcpy(&page[1][13], mac, 4);
     memcpy(&page[2][1], mac + 4, 2);
     memcpy(&page[2][3], ip, 4);
