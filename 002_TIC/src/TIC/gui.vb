@@ -29,8 +29,12 @@ Public Class gui
     Private engineering As frmEngineering
     Private LocRM As New Resources.ResourceManager("TIC.LanguageStrings", GetType(gui).Assembly)
 
+    ''' <summary>
+    ''' Keeps the splash until the window is ready; it paints now, before the pictures load.
+    ''' </summary>
     Public Sub setSplash(ByVal splash As frmAbout)
         Me.splash = splash
+        Application.DoEvents()
     End Sub
 
     Public Sub loadTICImage(ByVal fileName As String)
