@@ -324,7 +324,7 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
         return 0;
     case 40: if (d[0] > 1 || d[1] > 3) return -1;
         page[0][10] = (uint8_t)((page[0][10] & ~8) | (d[0] ? 8 : 0)); build[12] = d[1]; return 0;
-    case 42: cal_cold = d[0]; cal_hot = d[1]; page[2][7] = (uint8_t)(cal_cold + 50); return 0;
+    case 42: cal_cold = page[0][2] = d[0]; cal_hot = page[0][3] = d[1]; page[2][7] = (uint8_t)(cal_cold + 50); return 0;
     case 43: {
         if (npics == MAX_PICS) return -1;
         pics[npics] = (picture){next_id, rtc_now(), 30 + (int)(next_id % 40), 22, 100};

@@ -12,7 +12,7 @@ Public Class gui
     ''' <summary>
     ''' The program's folder, without a trailing "\".
     ''' </summary>
-    Public Shared WorkingDir As String = Application.StartupPath
+    Public Shared WorkingDir As String = IO.Path.GetDirectoryName(GetType(gui).Assembly.Location)
 
     ''' <summary>
     ''' The camera's answer to getImageDownloadBaudrate: this code asks for its fast rate, which the
