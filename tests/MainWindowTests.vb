@@ -193,6 +193,33 @@ Public Class MainWindowTests
         Assert.Equal({"Camera Location 1", "Camera Location 2"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
     End Sub
 
+    Private Shared Function control(Of T As Control)(ByVal f As Form, ByVal text As String) As T
+        For Each c As Control In f.Controls
+            If TypeOf c Is T AndAlso (text Is Nothing OrElse c.Text = text) Then Return CType(c, T)
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub RemoteControlCapturesShowsAndErasesPictures()
+        clearPanel()
+        cameraHolds(1)
+        clickMenu("Remote control...")
+        Dim remote As frmRemoteControl = mainWindow().getRemoteControl()
+        Dim count As Integer = Notify.TicCmdObj.getnumPics()
+        control(Of Button)(remote, "Capture picture").PerformClick()
+        Assert.Equal(count + 1, Notify.TicCmdObj.getnumPics())
+        control(Of NumericUpDown)(remote, Nothing).Value = count + 1
+        control(Of Button)(remote, "Download picture").PerformClick()
+        waitFor(Function() control(Of PictureBox)(remote, Nothing).Image IsNot Nothing AndAlso thumbnails().Count = 1)
+        Assert.Contains("Camera Location " & (count + 1), control(Of Label)(remote, Nothing).Text)
+        control(Of Button)(remote, "Show on camera").PerformClick()
+        control(Of Button)(remote, "Erase picture").PerformClick()
+        Assert.Equal(count, Notify.TicCmdObj.getnumPics())
+        remote.Close()
+        Assert.False(remote.Visible)
+    End Sub
+
     <Fact>
     Public Sub WithoutCameraTheCameraFeaturesAreOff()
         Dim getCurrent As MenuItem = menuItem(mainWindow().Menu.MenuItems, "Get current image")

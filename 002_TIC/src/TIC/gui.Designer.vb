@@ -34,6 +34,7 @@ Partial Class gui
     Friend WithEvents mItmGetCurrent As System.Windows.Forms.MenuItem
     Friend WithEvents mItmGetAll As System.Windows.Forms.MenuItem
     Friend WithEvents mItmRemoteControl As System.Windows.Forms.MenuItem
+    Friend WithEvents mItmSplash As System.Windows.Forms.MenuItem
     Friend WithEvents mItmTools As System.Windows.Forms.MenuItem
     Friend WithEvents mItmSpeed As System.Windows.Forms.MenuItem
     Friend WithEvents mItmSpeedCamera As System.Windows.Forms.MenuItem
@@ -79,6 +80,7 @@ Partial Class gui
         Me.mItmGetCurrent = New System.Windows.Forms.MenuItem()
         Me.mItmGetAll = New System.Windows.Forms.MenuItem()
         Me.mItmRemoteControl = New System.Windows.Forms.MenuItem()
+        Me.mItmSplash = New System.Windows.Forms.MenuItem()
         Me.mItmTools = New System.Windows.Forms.MenuItem()
         Me.mItmSpeed = New System.Windows.Forms.MenuItem()
         Me.mItmSpeedCamera = New System.Windows.Forms.MenuItem()
@@ -126,10 +128,11 @@ Partial Class gui
         Me.mItmDeleteUnselected.Text = "Delete &unselected"
         Me.mItmClear.Text = "C&lear"
         Me.mItmCamera.Text = "&Camera"
-        Me.mItmCamera.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mItmGetCurrent, Me.mItmGetAll, Me.mItmRemoteControl})
+        Me.mItmCamera.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mItmGetCurrent, Me.mItmGetAll, Me.mItmRemoteControl, Me.mItmSplash})
         Me.mItmGetCurrent.Text = "Get &current image"
         Me.mItmGetAll.Text = "Get &images..."
         Me.mItmRemoteControl.Text = "&Remote control..."
+        Me.mItmSplash.Text = "&Splash screen..."
         Me.mItmTools.Text = "&Tools"
         Me.mItmTools.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mItmSpeed, Me.mItmToolsSep, Me.mItmEngineering, Me.mItmFirstSetup, Me.mItmFinalTest, Me.mItmGenerateStartingValues, Me.mItmResetCounters})
         Me.mItmSpeed.Text = "Image download speed"

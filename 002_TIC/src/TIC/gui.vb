@@ -88,6 +88,7 @@ Public Class gui
         mItmGetCurrent.Enabled = enable
         mItmGetAll.Enabled = enable
         mItmRemoteControl.Enabled = enable
+        mItmSplash.Enabled = enable
         If cameraWindows Then
             mItmEngineering.Enabled = enable
             mItmFirstSetup.Enabled = enable
@@ -226,6 +227,11 @@ Public Class gui
             remoteControl = New frmRemoteControl()
         End If
         remoteControl.Show()
+    End Sub
+
+    Private Sub mItmSplash_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mItmSplash.Click
+        Dim splash As New frmCameraSplash()
+        splash.ShowDialog(Me)
     End Sub
 
     Private Sub mItmEngineering_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mItmEngineering.Click
