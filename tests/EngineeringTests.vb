@@ -591,7 +591,8 @@ Public Class EngineeringTests
                          Dim status As String = f.Controls.Find("txtDspCodeUpload", True)(0).Text
                          Dim steps As String() = {"", "File validation...PASSED", "Status: Sending block 3 of 32 [retries 0]"}
                          Dim buttons As String() = {"picLoadDspImageFile", "picSendDspImage", "PicCancel"}
-                         If stage < 3 AndAlso (stage > 0 Or Not status.Contains("...")) AndAlso status.StartsWith(steps(stage)) Then
+                         ' The validation still works after its PASSED text, until it puts the cursor back.
+                         If stage < 3 AndAlso (stage > 0 Or Not status.Contains("...")) AndAlso status.StartsWith(steps(stage)) AndAlso (stage <> 1 OrElse f.Cursor Is Cursors.Default) Then
                              Dim pic As Control = f.Controls.Find(buttons(stage), True)(0)
                              f.BeginInvoke(Sub() clickControl(pic))
                              stage += 1

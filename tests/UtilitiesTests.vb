@@ -22,6 +22,8 @@ Public Class UtilitiesTests
     <Fact>
     Public Sub SkimmingUsesTheModelsConstants()
         Dim skim As New Skimming()
+        ' The connected camera's model, which the window tests that follow rely on.
+        Dim model As String = Config.model
         Try
             Config.model = "P7150"
             Assert.Equal(3300, skim.calcMilliVolts(0))
@@ -30,7 +32,7 @@ Public Class UtilitiesTests
             Assert.Equal(2500, skim.calcMilliVolts(0))
             Assert.Equal(16383, skim.calcCounts(5000))
         Finally
-            Config.model = Nothing
+            Config.model = model
         End Try
     End Sub
 
