@@ -34,9 +34,6 @@ Partial Public Class ColourPalette
         NIGHTSEEKER_GREEN_BLACKHOT = 16
     End Enum
 
-    ''' <summary>
-    ''' getColourThemeString dereferences this, so it must be assigned before that method is called.
-    ''' </summary>
     Private LocRM As New System.Resources.ResourceManager("TIC.LanguageStrings", GetType(gui).Assembly)
     ''' <summary>
     ''' Each resource key is "COLOUR_THEME." followed by the enum member name, so renaming a member

@@ -39,11 +39,16 @@ Public Module TicMessage
         box.Controls.Add(lbl)
 
         closer.Interval = Math.Max(1, timeMs)
-        AddHandler closer.Tick, Sub() box.Close()
+        closer.Tag = box
+        AddHandler closer.Tick, AddressOf closeBox
         closer.Start()
         box.ShowDialog()
         closer.Dispose()
         box.Dispose()
+    End Sub
+
+    Private Sub closeBox(ByVal sender As Object, ByVal e As EventArgs)
+        CType(CType(sender, System.Windows.Forms.Timer).Tag, Form).Close()
     End Sub
 End Module
 End Namespace

@@ -6,10 +6,27 @@ Namespace TicControlLibrary
 Public Class TicButton
     Inherits Button
 
-    Public Property BalloonTitle As String
-    Public Property BalloonContent As String
-
+    Private m_balloonTitle As String
+    Private m_balloonContent As String
     Private balloon As New ToolTip
+
+    Public Property BalloonTitle() As String
+        Get
+            Return m_balloonTitle
+        End Get
+        Set(ByVal value As String)
+            m_balloonTitle = value
+        End Set
+    End Property
+
+    Public Property BalloonContent() As String
+        Get
+            Return m_balloonContent
+        End Get
+        Set(ByVal value As String)
+            m_balloonContent = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' The balloon points at the middle of the button and closes after five seconds.

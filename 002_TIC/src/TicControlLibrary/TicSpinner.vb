@@ -6,13 +6,39 @@ Namespace TicControlLibrary
 Public Class TicSpinner
     Inherits NumericUpDown
 
-    Public Property LowerLimit As Integer
-    Public Property UpperLimit As Integer
-    Public Property Units As String
-
+    Private m_lowerLimit As Integer
+    Private m_upperLimit As Integer
+    Private m_units As String
     Private rangeTip As ToolTip
     Private normalBackColor As Color
     Private marked As Boolean
+
+    Public Property LowerLimit() As Integer
+        Get
+            Return m_lowerLimit
+        End Get
+        Set(ByVal value As Integer)
+            m_lowerLimit = value
+        End Set
+    End Property
+
+    Public Property UpperLimit() As Integer
+        Get
+            Return m_upperLimit
+        End Get
+        Set(ByVal value As Integer)
+            m_upperLimit = value
+        End Set
+    End Property
+
+    Public Property Units() As String
+        Get
+            Return m_units
+        End Get
+        Set(ByVal value As String)
+            m_units = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Both limits are included, so a value equal to either one is in range.

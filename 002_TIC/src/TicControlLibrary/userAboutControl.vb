@@ -22,7 +22,7 @@ Public Class userAboutControl
             item.AutoSize = True
             item.BackColor = Color.Transparent
             item.Location = New Point(24, y)
-            y += If(item Is lblTitle, 56, 24)
+            y += IIf(item Is lblTitle, 56, 24)
             Controls.Add(item)
         Next
         lnkLicence.Text = "Licence"
