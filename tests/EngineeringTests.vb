@@ -67,7 +67,7 @@ Public Class EngineeringTests
     ''' <summary>
     ''' Types fileName into an open or save file dialog and presses its Open/Save button.
     ''' </summary>
-    Private Shared Function fileDialog(ByVal f As Form, ByVal fileName As String) As Boolean
+    Friend Shared Function fileDialog(ByVal f As Form, ByVal fileName As String) As Boolean
         Dim owner As FieldInfo = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
         If owner Is Nothing OrElse Not TypeOf owner.GetValue(f) Is FileDialog Then Return False
         Dim dialog As Object = owner.GetValue(f)
@@ -158,6 +158,22 @@ Public Class EngineeringTests
             sum += Convert.ToInt32(record.Substring(i, 2), 16)
         Next
         Return ((256 - sum Mod 256) Mod 256).ToString("X2")
+    End Function
+
+    ''' <summary>
+    ''' The command log written while job runs, "" if nothing reached the camera.
+    ''' </summary>
+    Private Shared Function logged(ByVal job As Action) As String
+        Dim logFile As String = gui.WorkingDir & "\log.txt"
+        IO.File.Delete(logFile)
+        Log.Enabled = True
+        Try
+            job()
+        Finally
+            Log.Enabled = False
+        End Try
+        If Not IO.File.Exists(logFile) Then Return ""
+        Return IO.File.ReadAllText(logFile)
     End Function
 #End Region
 
@@ -360,6 +376,24 @@ Public Class EngineeringTests
     End Sub
 
     <Fact>
+    Public Sub DisplayFactoryViewIsPermanentlySavedAsCustomerSettings()
+        onTab("tabDisplaySettings", Sub()
+            Dim customer As DisplaySettings = Notify.TicCmdObj.getDisplaySettings(True)
+            ctl("cmbDisplaySettings").SelectedIndex = 0
+            Application.DoEvents()
+            Dim us As Boolean = ctl("chUSDate").Checked
+            ctl("chUSDate").Checked = Not us
+            Try
+                Assert.Contains("SaveDisplaySettings-Customer", logged(Sub() click("btnCopyDisplaySettings")))
+                Assert.Equal(Not us, Notify.TicCmdObj.getDisplaySettings(True).DateFormatUS)
+                Assert.Equal(us, Notify.TicCmdObj.getDisplaySettings(False).DateFormatUS)
+            Finally
+                Notify.TicCmdObj.setDisplaySettings(True, customer.compile())
+            End Try
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DisplayInitialisationFilesGeneratedLoadBackIntoTheTab()
         open("tabDisplaySettings")
         Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".csv")
@@ -508,15 +542,10 @@ Public Class EngineeringTests
     <Fact>
     Public Sub TemperatureOutOfRangeValueIsRefusedAndNothingIsSent()
         onTab("tabTemp", Sub()
-            Dim logFile As String = gui.WorkingDir & "\log.txt"
             Dim spinner As TicControlLibrary.TicSpinner = ctl("numHumidityWarningThreshold")
             spinner.Value = spinner.UpperLimit + 1
-            IO.File.Delete(logFile)
-            Log.Enabled = True
-            click("btnApplyTempSettings")
-            Log.Enabled = False
+            Assert.Equal("", logged(Sub() click("btnApplyTempSettings")))
             Assert.Equal("Cannot Proceed Value(s) Out of Range", ctl("btnApplyTempSettings").BalloonTitle)
-            Assert.False(IO.File.Exists(logFile))
             refresh()
             Assert.False(spinner.IsOutofRange)
         End Sub)
@@ -634,6 +663,26 @@ Public Class EngineeringTests
             Assert.Contains("No Errors", ctl("txtErrorStatus").Text)
         End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The camera's own restore leaves the histogram limits, which the TECless build then sets.
+    ''' </summary>
+    <Fact>
+    Public Sub SystemRestoreDefaultsAppliesTheBuildsCalibrationRatesAndHistogramLimits()
+        onTab("tabSystem", Sub()
+            Dim limits As New ArrayList
+            Dim calibration As New CalibrationParameters
+            Utilities.TicBuild.Config.model = "P7150"
+            Notify.TicCmdObj.setDynamicCalOn(False)
+            Call New commonCalls().setHistogramLimits(0, 100)
+            click("btnRestoreFactoryDefaults")
+            Assert.Contains("Factory Defaults Restored", messages)
+            calibration.refresh()
+            Assert.Equal(New Integer() {3, 10, 30, 30}, New Integer() {calibration.Dynamic_rate_one, calibration.Dynamic_rate_two, calibration.Dynamic_rate_three, calibration.Dynamic_rate_four})
+            Notify.TicCmdObj.getHistogramLimits(limits)
+            Assert.Equal(New Integer() {1000, 3200}, New Integer() {limits(0) * 256 + limits(1), limits(2) * 256 + limits(3)})
+        End Sub)
+    End Sub
 #End Region
 
 #Region "Menus"
@@ -676,6 +725,23 @@ Public Class EngineeringTests
             Next
             Assert.Contains("getAllTemperatures", viewer.Controls(0).Text)
             viewer.Close()
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A rate written leaves a change pending; File > Exit asks, and Yes saves the settings and the
+    ''' customer display settings before the window hides.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitWithAChangePendingSavesItWhenAnsweredYes()
+        onTab("tabCalibration", Sub()
+            click("btnUpdateDynCalRate")
+            Assert.True(SaveSettingsPending.State)
+            Dim sent As String = logged(Sub() click("MenuItem2"))
+            Assert.Contains("saveCurrentSettings", sent)
+            Assert.Contains("SaveDisplaySettings-Customer", sent)
+            Assert.False(SaveSettingsPending.State)
+            Assert.False(eng.Visible)
         End Sub)
     End Sub
 #End Region

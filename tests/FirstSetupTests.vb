@@ -19,7 +19,7 @@ Public Class FirstSetupTests
     ''' Runs act once on the last visible open form that passes test and has no modal box (a pop-up
     ''' of its own Load) above it; a modal dialog's loop keeps the timer going.
     ''' </summary>
-    Private Shared Sub onDialog(ByVal test As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+    Friend Shared Sub onDialog(ByVal test As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    Dim forms As FormCollection = Application.OpenForms
@@ -42,7 +42,7 @@ Public Class FirstSetupTests
     ''' <summary>
     ''' Clicks the button named, or on a message box the one with that text.
     ''' </summary>
-    Private Shared Sub click(ByVal f As Form, ByVal button As String)
+    Friend Shared Sub click(ByVal f As Form, ByVal button As String)
         For Each c As Control In f.Controls
             If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then CType(c, Button).PerformClick() : Return
         Next
@@ -110,23 +110,6 @@ Public Class FirstSetupTests
             Notify.TicCmdObj.restoreDisplayDefaults(False)
             IO.File.Delete(file)
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub CameraDefaultsApplyTheBuildsCalibrationRatesAndHistogramLimits()
-        connect()
-        Dim limits As New ArrayList
-        Dim calibration As New CalibrationParameters
-        Config.model = "P7150"
-        Notify.TicCmdObj.setDynamicCalOn(False)
-        Call New commonCalls().setHistogramLimits(0, 100)
-
-        Call New UpdateCameraDefaults().defaults()
-
-        calibration.refresh()
-        Assert.Equal(New Integer() {3, 10, 30, 30}, New Integer() {calibration.Dynamic_rate_one, calibration.Dynamic_rate_two, calibration.Dynamic_rate_three, calibration.Dynamic_rate_four})
-        Notify.TicCmdObj.getHistogramLimits(limits)
-        Assert.Equal(New Integer() {1000, 3200}, New Integer() {limits(0) * 256 + limits(1), limits(2) * 256 + limits(3)})
     End Sub
 
     <Fact>

@@ -1,9 +1,10 @@
 Imports System.IO
+Imports System.Reflection
 Imports TIC
 
 ''' <summary>
-''' The main window's image jobs, through gui and its ThumbnailPanel as the program joins them,
-''' with the stand-in camera for downloads and .tic files made by TicImage.save.
+''' The main window's image jobs and Tools dialogs, through gui and its ThumbnailPanel as the program
+''' joins them, with the stand-in camera for downloads and .tic files made by TicImage.save.
 ''' </summary>
 Public Class MainWindowTests
 
@@ -140,18 +141,72 @@ Public Class MainWindowTests
         clearPanel()
     End Sub
 
+    ''' <summary>
+    ''' One picture alone in the panel, selected, as the thumbnail menu's items work on the selection.
+    ''' </summary>
+    Private Shared Function onePicture() As ImageThumbnail
+        clearPanel()
+        mainWindow().loadTICImage(savedPicture(newFolder(), "menu", 5, 5))
+        Dim pic As ImageThumbnail = Assert.Single(thumbnails())
+        pic.Selected = True
+        Return pic
+    End Function
+
+    ''' <summary>
+    ''' Picks an item of the picture's thumbnail menu; with an extension, a new file of that type is
+    ''' given to the file dialog it opens, and returned.
+    ''' </summary>
+    Private Shared Function thumbMenu(ByVal pic As ImageThumbnail, ByVal item As String, Optional ByVal extension As String = Nothing) As String
+        Dim file As String = Path.Combine(newFolder(), "menu" & extension)
+        If extension IsNot Nothing Then FirstSetupTests.onDialog(Function(f) f.Modal, Sub(f) EngineeringTests.fileDialog(f, file))
+        menuItem(pic.ContextMenu.MenuItems, item).PerformClick()
+        Return file
+    End Function
+
     <Fact>
     Public Sub PaletteChosenFromTheThumbnailMenuRecoloursThePicture()
-        clearPanel()
-        mainWindow().loadTICImage(savedPicture(newFolder(), "colour", 5, 5))
-        Dim pic As ImageThumbnail = thumbnails()(0)
-        Dim menu As ThumbMenu = CType(pic.ContextMenu, ThumbMenu)
-        pic.Selected = True
-        menuItem(menu.MenuItems, New ColourPalette().getColourThemeString(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT)).PerformClick()
+        Dim pic As ImageThumbnail = onePicture()
+        thumbMenu(pic, New ColourPalette().getColourThemeString(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT))
         Assert.Equal(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT, pic.getImage().Palette)
         Dim saved As String = Path.Combine(newFolder(), "colour.tic")
         pic.getImage().save(saved)
         Assert.Equal(ColourPalette.COLOUR_THEMES.HEATFINDER_RED_WHITEHOT, New TicImage(saved).Palette)
+    End Sub
+
+    <Fact>
+    Public Sub SaveFromTheThumbnailMenuWritesATicFileThatLoadsBack()
+        Dim pic As ImageThumbnail = onePicture()
+        mainWindow().loadTICImage(thumbMenu(pic, "Save as TIC image...", ".tic"))
+        Assert.Equal(pic.Info, thumbnails()(1).Info)
+        Assert.Equal(pic.getImage().Temperature, thumbnails()(1).getImage().Temperature)
+    End Sub
+
+    <Fact>
+    Public Sub ExportFromTheThumbnailMenuWritesTheCardAsABitmap()
+        Dim pic As ImageThumbnail = onePicture()
+        Using exported As New Bitmap(thumbMenu(pic, "Export...", ".bmp"))
+            Assert.Equal(New Size(360, 320), exported.Size)
+            Assert.Equal(CType(pic.getImage().ImageforDisplay, Bitmap).GetPixel(100, 100).ToArgb(), exported.GetPixel(120, 115).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFromTheThumbnailMenuTakesThePictureAway()
+        thumbMenu(onePicture(), "Remove")
+        Assert.Empty(thumbnails())
+    End Sub
+
+    <Fact>
+    Public Sub RightClickOnThePictureShowsItZoomed()
+        Dim pic As ImageThumbnail = onePicture()
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pic.Controls(0), New Object() {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        Dim zoom As Form = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is ImageZoom AndAlso f.Visible Then zoom = f
+        Next
+        Dim shown As Bitmap = CType(CType(zoom.Controls("picBox"), PictureBox).Image, Bitmap)
+        Assert.Equal(CType(pic.getImage().ImageforDisplay, Bitmap).GetPixel(100, 100).ToArgb(), shown.GetPixel(100, 100).ToArgb())
+        zoom.Close()
     End Sub
 
     <Fact>
@@ -234,6 +289,48 @@ Public Class MainWindowTests
         End Try
         mainWindow().getNotifier().connect(False)
         Assert.True(getCurrent.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub GenerateSetStartingValuesWritesTheValuesEntered()
+        mainWindow()
+        Dim file As String = Path.Combine(gui.WorkingDir, "setStartingValue.ini")
+        Dim before As Byte() = Nothing
+        If IO.File.Exists(file) Then before = IO.File.ReadAllBytes(file)
+        Try
+            FirstSetupTests.onDialog(Function(f) TypeOf f Is frmGenerateSetStartingValue, Sub(f)
+                                                                                             Dim values As Integer() = {12100, 9100, 610}
+                                                                                             Dim names As String() = {"numVfid", "numVSkimming", "numUlis_30deg_ref_val"}
+                                                                                             For i As Integer = 0 To 2
+                                                                                                 CType(f.Controls.Find(names(i), True)(0), TicControlLibrary.VoltageTracker).Counts = values(i)
+                                                                                             Next
+                                                                                             FirstSetupTests.click(f, "btnGenerate")
+                                                                                             FirstSetupTests.click(f, "btnClose")
+                                                                                         End Sub)
+            clickMenu("Generate Set Starting Values...")
+            Assert.Contains("Mode 0,12100,9100,610,", IO.File.ReadAllLines(file))
+        Finally
+            If before Is Nothing Then IO.File.Delete(file) Else IO.File.WriteAllBytes(file, before)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The stand-in keeps the cold starts in byte 6 of the status report and the run time in bytes
+    ''' 8 to 11 (11 counts the records, which forceStatusReportUpdate raises).
+    ''' </summary>
+    <Fact>
+    Public Sub ResetCountersClearsTheRunTimeAndColdStartCounts()
+        mainWindow()
+        Notify.TicCmdObj.forceStatusReportUpdate()
+        Assert.NotEqual(0, CInt(Notify.TicCmdObj.getStatusReport()(11)))
+        FirstSetupTests.onDialog(Function(f) TypeOf f Is RALLEREX.frmResetCounters, Sub(f)
+                                                                                       CType(f.Controls.Find("CheckBoxRunTimeCounter", True)(0), CheckBox).Checked = True
+                                                                                       CType(f.Controls.Find("CheckBoxColdStartCounter", True)(0), CheckBox).Checked = True
+                                                                                       FirstSetupTests.click(f, "btnOK")
+                                                                                   End Sub)
+        clickMenu("Reset Counters...")
+        Dim report As ArrayList = Notify.TicCmdObj.getStatusReport()
+        Assert.Equal(New Integer() {0, 0, 0, 0, 0}, New Integer() {report(6), report(8), report(9), report(10), report(11)})
     End Sub
 
 End Class
