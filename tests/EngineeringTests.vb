@@ -140,6 +140,13 @@ Public Class EngineeringTests
     End Sub
 
     ''' <summary>
+    ''' Presses (OnMouseDown) or releases (OnMouseUp) the left button over a control.
+    ''' </summary>
+    Private Shared Sub mouse(ByVal name As String, ByVal handler As String)
+        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl(name), New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
+    ''' <summary>
     ''' The grid's rows as "row,column" of the last two cells, one a line.
     ''' </summary>
     Private Shared Function gridText(ByVal grid As DataGrid) As String
@@ -229,6 +236,21 @@ Public Class EngineeringTests
         End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The link carries bytes: a temperature wider than one is sent as its low eight bits.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationTemperatureWiderThanAByteIsSavedAsItsLowByte()
+        onTab("tabCalibration", Sub()
+            autoSensitivity(False)
+            setNum("numCalibColdTemp", 300)
+            click("btnTempSave")
+            Assert.Contains("Data Saved.", messages)
+            refresh()
+            Assert.Equal(CDec(300 And 255), num("numCalibColdTemp"))
+        End Sub)
+    End Sub
+
     <Fact>
     Public Sub CalibrationDynamicRatesWrittenAreReadBackAndForcedCalibrationIsAcknowledged()
         onTab("tabCalibration", Sub()
@@ -296,6 +318,25 @@ Public Class EngineeringTests
             Assert.Equal(18D, num("numHorizontalPosition"))
             Assert.Equal("YES", ctl("cmbVerticalFlip").Text)
             Assert.Equal(200D, num("numTint"))
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Get test data appends a row (date, time, then one value a column) whose Vfid and Vskim are
+    ''' the current mode's, as the Calibration tab shows them in counts.
+    ''' </summary>
+    <Fact>
+    Public Sub TeclessGetTestDataAppendsARowWithTheCurrentModesBiases()
+        onTab("tabTECless", Sub()
+            click("cntxtmnuGetTestData")
+            Assert.Contains("Test Data Saved.", messages)
+            Dim lines As String() = IO.File.ReadAllLines(gui.WorkingDir & "\TEClessTestData.csv")
+            Dim row As String() = lines(lines.Length - 1).Split(","c)
+            Assert.Equal(lines(0).Split(","c).Length + 1, row.Length)
+            ctl("engineeringTab").SelectedTab = CType(ctl("tabCalibration"), TabPage)
+            refresh()
+            Assert.Equal(num("numVfid"), CDec(row(2)))
+            Assert.Equal(num("numVSkimming"), CDec(row(3)))
         End Sub)
     End Sub
 #End Region
@@ -403,7 +444,7 @@ Public Class EngineeringTests
             setNum("numRows", 8)
             setNum("numCols", 9)
             click("btnReview")
-            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl("pnlNorth"), New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            mouse("pnlNorth", "OnMouseUp")
             Assert.Equal(7D, num("numRows"))
             click("btnKillPixel")
             setNum("numRows", 0)
@@ -430,6 +471,24 @@ Public Class EngineeringTests
             Assert.Contains("Dead Pixels successfully read.", messages)
             Assert.Contains("5,6", gridText(ctl("deadPixDataGrid")))
             Notify.TicCmdObj.restorePixel(5, 6)
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The camera hears the step past the edge; the window stops at its spinner's limit.
+    ''' </summary>
+    <Fact>
+    Public Sub PixelEastHeldStopsAtTheLastColumnWithNoMessage()
+        onTab("tabPixel", Sub()
+            click("cmdEnterCorrection")
+            messages.Clear()
+            setNum("numCols", 318)
+            mouse("pnlEast", "OnMouseDown")
+            wait(700)
+            mouse("pnlEast", "OnMouseUp")
+            Assert.Equal(319D, num("numCols"))
+            Assert.Empty(messages)
+            click("cmdExitCorrection")
         End Sub)
     End Sub
 #End Region

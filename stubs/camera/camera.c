@@ -30,6 +30,8 @@ typedef struct { uint32_t id; time_t taken; int spot, ambient, gain; } picture;
 
 static int ready;
 static uint8_t page[7][17], disp[2][9], build[14], report[18], sensor[3], hist[4];
+static uint8_t temps[10];       /* readings (cmd 11): spot, heatsink, lens, sensor + 50, flags, ambient */
+static int humidity;            /* %RH; the status report's byte 3 keeps the highest, cleared by cmd 59 */
 static uint8_t killed[16][3];
 static int nkilled, kill_mode;
 static int tint[4], vheat[4], vgain[4];
@@ -101,6 +103,9 @@ static void power_on(void)
     memcpy(build, b, sizeof b);
     uint8_t r[18] = {0, 35, 48, 60, 41, 44, 12, 39, 0, 0x04, 0xD2, 3, 0x04, 0xD2, 0, 0, 0, 192};
     memcpy(report, r, sizeof r);
+    uint8_t t[10] = {0, 25, 0, 31, 0, 27, 80, 0, 0, 22};
+    memcpy(temps, t, sizeof t);
+    humidity = 38;
     sensor[0] = 0x10; sensor[1] = 0x08; sensor[2] = 0x85;
     word(hist, 1000); word(hist + 2, 3200);
     for (int i = 0; i < 3; i++) {
@@ -153,8 +158,17 @@ static void bcd_time(uint8_t *p, time_t t, int order_hms_first)
     memcpy(p + 3, order_hms_first ? dmy : hms, 3);
 }
 
+/* The scene's picture byte at (x, y): a gradient with a warm disc placed by the picture's id. */
+static int scene(uint32_t id, int x, int y)
+{
+    int cx = 60 + (int)(id * 37 % 200), cy = 50 + (int)(id * 53 % 140);
+    int dx = x - cx, dy = y - cy, r2 = dx * dx + dy * dy, v = 40 + y / 3 + x / 8;
+    if (r2 < 1600) v += 120 - r2 * 120 / 1600;
+    return v > 255 ? 255 : v;
+}
+
 /* One quarter of a stored picture: 36-byte header, then temperature and picture byte of each
- * pixel of rows 60q..60q+59. The scene is a gradient with a warm disc placed by the picture. */
+ * pixel of rows 60q..60q+59. */
 static void picture_packet(uint8_t *p, const picture *pic, int q)
 {
     struct tm tm;
@@ -167,14 +181,10 @@ static void picture_packet(uint8_t *p, const picture *pic, int q)
     p[26] = (uint8_t)(pic->gain >> 8); p[27] = (uint8_t)pic->gain;
     word(p + 30, pic->spot & 0xFFFF);
     word(p + 34, pic->ambient & 0xFFFF);
-    int cx = 60 + (int)(pic->id * 37 % 200), cy = 50 + (int)(pic->id * 53 % 140);
     uint8_t *d = p + 36;
     for (int y = 60 * q; y < 60 * q + 60; y++)
         for (int x = 0; x < W; x++) {
-            int dx = x - cx, dy = y - cy, r2 = dx * dx + dy * dy;
-            int v = 40 + y / 3 + x / 8;
-            if (r2 < 1600) v += 120 - r2 * 120 / 1600;
-            if (v > 255) v = 255;
+            int v = scene(pic->id, x, y);
             *d++ = (uint8_t)(v / 2);
             *d++ = (uint8_t)v;
         }
@@ -255,10 +265,7 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
     case 4: if (d[0] > 6) return -1; memcpy(r, page[d[0]], 17); return 17;
     case 5: if (d[0] > 6) return -1; memcpy(&page[d[0]][1], d + 1, 16); return 0;
     case 6: defaults(); return 0;
-    case 11: {
-        uint8_t t[10] = {0, 25, 0, 31, 0, 27, 80, 0, 0, 22};
-        memcpy(r, t, 10); return 10;
-    }
+    case 11: memcpy(r, temps, 10); return 10;
     case 12:
         page[0][10] = (uint8_t)((page[0][10] & ~4) | (d[0] ? 4 : 0));
         page[1][1] = d[1]; page[1][2] = d[2]; page[6][7] = d[3]; page[6][8] = d[4]; return 0;
@@ -278,7 +285,8 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
         r[1] = 0; word(r + 2, nkilled); r[4] = (uint8_t)nkilled; return 5;
     case 24: {
         int row = d[0], col = d[1] << 8 | d[2], i;
-        if (row >= H || col >= W || d[3] > 2) return -1;
+        /* a review off the sensor is heard and changes nothing; a kill or restore there is refused */
+        if (d[3] > 2 || row >= H || col >= W) return d[3] ? -1 : 0;
         kill_mode = d[4];
         for (i = 0; i < nkilled; i++)
             if (killed[i][0] == row && (killed[i][1] << 8 | killed[i][2]) == col) break;
@@ -379,15 +387,26 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
         struct tm tm;
         time_t now = rtc_now();
         if (d[0] > 1) return -1;
+        /* page 1: Humidity, Tamb, Tsens, Tshut (the lens), Tspot, then PixMin, PixMax, PixMean and
+         * 8 x 8 samples of the live scene, the picture cmd 43 would take now */
         if (d[0] == 1) {
-            for (int i = 0; i < 4; i++) { memcpy(r + 4 * i, vfid_at(i), 2); memcpy(r + 4 * i + 2, vskim_at(i), 2); }
-            return 16;
+            int lo = 255, hi = 0, sum = 0;
+            for (int y = 0; y < H; y++)
+                for (int x = 0; x < W; x++) {
+                    int v = scene(next_id, x, y);
+                    lo = v < lo ? v : lo; hi = v > hi ? v : hi; sum += v;
+                }
+            int w[8] = {humidity, getword(temps + 8), temps[6] - 50, getword(temps + 4), getword(temps),
+                        lo, hi, sum / (W * H)};
+            for (int i = 0; i < 8; i++) word(r + 2 * i, w[i]);
+            for (int i = 0; i < 64; i++) word(r + 16 + 2 * i, scene(next_id, 20 + 40 * (i % 8), 15 + 30 * (i / 8)));
+            return 144;
         }
-        gmtime_r(&now, &tm);
+        gmtime_r(&now, &tm);            /* page 0: date, time, then the current mode's Vfid, Vskim, Tint, Vheat */
         r[0] = 0;
         r[1] = bcd(tm.tm_mday); r[2] = bcd(tm.tm_mon + 1); r[3] = bcd(tm.tm_year % 100);
         r[4] = bcd(tm.tm_hour); r[5] = bcd(tm.tm_min); r[6] = bcd(tm.tm_sec);
-        word(r + 7, 250); word(r + 9, 310); word(r + 11, 270); word(r + 13, 220);
+        memcpy(r + 7, vfid_at(m), 2); memcpy(r + 9, vskim_at(m), 2); word(r + 11, tint[m]); word(r + 13, vheat[m]);
         return 15;
     }
     case 92: {

@@ -1,5 +1,5 @@
 /* Stand-in for the SiLabs driver DLLs SiUSBXp.dll and CP210xManufacturing.dll (not on this
- * machine): exactly the functions usbSiLabs.vb declares, over the stand-in camera in camera.c.
+ * machine): the functions usbSiLabs.vb declares and calls, over the stand-in camera in camera.c.
  * Built once as libSiUSBXp.so; libCP210xManufacturing.so is a link to it, so both names share
  * one camera. Handles are 32-bit ints; only the handle of the last open is valid.
  * Return codes: 0 success, 0x01 invalid handle, 0x09 invalid baud rate, 0xFF device not found. */
@@ -23,7 +23,6 @@ typedef struct {
 static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
 static int handle, is_open, next_handle = 0x100;
 static long baud = 9600;
-static int read_timeout = 1000, write_timeout = 1000;
 static baud_config table[32];
 
 /* CP2102 baud table, fastest first; entry 31 is the 300 baud entry */
@@ -67,26 +66,9 @@ static int do_close(int h)
     return OK;
 }
 
-static int product_string(int dev, char *s, int opt)
-{
-    const char *v;
-    if (!cam_present() || dev != 0) return NOT_FOUND;
-    switch (opt) {
-    case 0: v = "TIC0001"; break;
-    case 1: v = "Thermal camera (stand-in)"; break;
-    case 2: v = "stub0"; break;
-    case 3: v = cam_vid() == 0x0FD3 ? "0FD3" : "????"; break;
-    case 4: v = cam_pid() == 0x0103 ? "0103" : "????"; break;
-    default: return 0x06;
-    }
-    if (s) strcpy(s, v);
-    return OK;
-}
-
 /* ---- SiUSBXp.dll ---- */
 
 int SI_GetNumDevices(int32_t *n) { LOCKED((*n = cam_present(), OK)); }
-int SI_GetProductString(int32_t dev, char *s, int32_t opt) { LOCKED(product_string(dev, s, opt)); }
 int SI_Open(int32_t index, int32_t *h) { LOCKED(do_open(index, h)); }
 int SI_Close(int32_t h) { LOCKED(do_close(h)); }
 
@@ -120,8 +102,7 @@ static int do_flush(int h, int tx, int rx)
 }
 
 int SI_FlushBuffers(int32_t h, uint8_t tx, uint8_t rx) { LOCKED(do_flush(h, tx, rx)); }
-int SI_SetTimeouts(int32_t r, int32_t w) { LOCKED((read_timeout = r, write_timeout = w, OK)); }
-int SI_GetTimeouts(int32_t *r, int32_t *w) { LOCKED((*r = read_timeout, *w = write_timeout, OK)); }
+int SI_SetTimeouts(int32_t r, int32_t w) { (void)r; (void)w; return OK; }   /* reads here never wait */
 
 static int do_check(int h, uint32_t *n, uint32_t *status)
 {
@@ -144,7 +125,6 @@ int SI_SetFlowControl(int32_t h, uint8_t cts, uint8_t rts, uint8_t dtr, uint8_t 
 /* ---- CP210xManufacturing.dll (same device and handle) ---- */
 
 int CP210x_GetNumDevices(int32_t *n) { return SI_GetNumDevices(n); }
-int CP210x_GetProductString(int32_t dev, char *s, int32_t opt) { return SI_GetProductString(dev, s, opt); }
 int CP210x_Open(int32_t index, int32_t *h) { return SI_Open(index, h); }
 int CP210x_Close(int32_t *h) { return SI_Close(*h); }
 int CP210x_Reset(int32_t h) { LOCKED(do_close(h)); }       /* the device re-enumerates */

@@ -11,6 +11,7 @@ Namespace TIC
 ''' byte is stuffed. writeRead's third argument is how many seconds the camera may stay silent
 ''' (0 takes the default), the fourth marks a picture packet and the fifth is its data length;
 ''' readData's second argument is the type of the pass-through frame whose answer it reads.
+''' Each parameter goes out as its low eight bits, as on a byte link: 300 as 44, -1 as 255.
 ''' </summary>
 Public Class UsbIOWrapper
 
@@ -88,7 +89,7 @@ Public Class UsbIOWrapper
         Dim frame As New ArrayList
         Dim i As Integer
         For i = 1 To writePayload.Count - 1
-            frame.Add(CByte(writePayload(i)))
+            frame.Add(CByte(CInt(writePayload(i)) And 255))
         Next
         SyncLock linkLock
             readPayload.Clear()
