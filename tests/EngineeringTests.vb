@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports TIC
+Imports Utilities.TicBuild
 
 ''' <summary>
 ''' The Engineering window's jobs, tab by tab, opened from the main window's Tools menu against
@@ -360,20 +361,39 @@ Public Class EngineeringTests
     End Sub
 
     <Fact>
+    Public Sub DisplayTextColourShownAndSentIsTheCamerasOwn()
+        onTab("tabDisplaySettings", Sub()
+            Dim settings As DisplaySettings = Notify.TicCmdObj.getDisplaySettings(True)
+            settings.TextColour = DisplaySettings.COLOUR.WHITE
+            Notify.TicCmdObj.setDisplaySettings(True, settings.compile)
+            ctl("cmbDisplaySettings").SelectedIndex = 1
+            refresh()
+            Assert.Equal("White", ctl("cmbTextColour").Text)
+            ctl("cmbTextColour").SelectedItem = "Black"
+            click("btnDisplayTempWrite")
+            Assert.Equal(DisplaySettings.COLOUR.BLACK, Notify.TicCmdObj.getDisplaySettings(True).TextColour)
+            Notify.TicCmdObj.setDisplaySettings(True, settings.compile)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DisplayInitialisationFilesGeneratedLoadBackIntoTheTab()
         open("tabDisplaySettings")
         Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".csv")
+        Dim ipFile As String = Path.Combine(gui.WorkingDir, "vellatix_Argus4_ip.ini")
+        Dim shipped As Byte() = IO.File.ReadAllBytes(ipFile)
         Try
             Dim us As Boolean = ctl("chUSDate").Checked
             answer = Function(f) fileDialog(f, file)
             click("btnGenInitFile")
             Assert.True(IO.File.Exists(file))
-            Assert.True(IO.File.Exists(gui.WorkingDir & "\vellatix_Argus4_ip.ini"))
+            Assert.NotEqual(shipped, IO.File.ReadAllBytes(ipFile))
             ctl("chUSDate").Checked = Not us
             click("btnLoadInitFile")
             Assert.Equal(us, ctl("chUSDate").Checked)
         Finally
             IO.File.Delete(file)
+            IO.File.WriteAllBytes(ipFile, shipped)
             finish()
         End Try
     End Sub
@@ -457,6 +477,32 @@ Public Class EngineeringTests
             ctl("cmbModes").SelectedIndex = 0
             click("btnModesApply")
         End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' On the TECless build the camera's current mode gets its own biases.
+    ''' </summary>
+    <Fact>
+    Public Sub ModeWriteOnTeclessBuildGivesTheCurrentModeItsOwnBiases()
+        Dim model As String = Config.model
+        Config.model = "P7150"
+        Try
+            onTab("tabMode", Sub()
+                ctl("chSensitivity_mode_auto").Checked = False
+                click("btnModesSensitivity")
+                ctl("cmbModes").SelectedIndex = 2
+                click("btnModesApply")
+                ctl("FidMode2").VoltsValue = 2200 : ctl("SkimMode2").VoltsValue = 4400
+                ctl("FidMode0").VoltsValue = 2650 : ctl("SkimMode0").VoltsValue = 4500
+                click("btnModeWrite")
+                refresh()
+                Assert.Equal(New Integer() {2200, 4400, 2650, 4500}, New Integer() {ctl("FidMode2").VoltsValue, ctl("SkimMode2").VoltsValue, ctl("FidMode0").VoltsValue, ctl("SkimMode0").VoltsValue})
+                ctl("cmbModes").SelectedIndex = 0
+                click("btnModesApply")
+            End Sub)
+        Finally
+            Config.model = model
+        End Try
     End Sub
 #End Region
 

@@ -101,7 +101,7 @@ Public Class FirstSetupTests
                 Assert.False(ds.TempBar)
                 Assert.False(ds.ZoomX4Authorisation)
                 Assert.Equal(2, ds.Brightness)
-                Assert.Equal(DisplaySettings.COLOUR.WHITE, ds.TextColour)
+                Assert.Equal(DisplaySettings.COLOUR.BLACK, ds.TextColour)
                 Assert.Equal(DisplaySettings.TEMP_UNITS.CENTIGRADE, ds.TempUnits)
                 Assert.Equal(DisplaySettings.CAMERA_LANGUAGES.GERMAN, ds.CameraLanguage)
             Next
@@ -129,21 +129,31 @@ Public Class FirstSetupTests
         Assert.Equal(New Integer() {1000, 3200}, New Integer() {limits(0) * 256 + limits(1), limits(2) * 256 + limits(3)})
     End Sub
 
+    ''' <summary>
+    ''' Set Starting Values on the TECless build reads the two files shipped beside the program, and
+    ''' the Starting Values dialog's load puts their values into the camera. The files are given
+    ''' values the camera's defaults lack, then put back as shipped.
+    ''' </summary>
     <Fact>
-    Public Sub ProductionDefaultsPutBackStartingValuesAndIpAddress()
-        connect()
-        Dim workingDir As String = gui.WorkingDir
-        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Public Sub StartingValuesLoadPutsTheShippedFilesValuesIntoTheCamera()
+        Dim setup As frmProductionSetupSubAssembly = openSetup()
+        Dim files As String() = {Path.Combine(gui.WorkingDir, "setStartingValue.ini"), Path.Combine(gui.WorkingDir, "vellatix_Argus4_ip.ini")}
+        Dim values As String() = {"Mode 0,12000,9000,600,", "IP,127.0.0.2,"}
+        Dim shipped(1)() As Byte
+        Dim config As String = configFile(Path.GetTempPath())
         Try
-            gui.WorkingDir = dir
-            Config.model = "P7150"
-            IO.File.WriteAllLines(Path.Combine(dir, "setStartingValue.ini"), New String() {"Set Starting Values Initialisation file,", "", "Mode,FID,SKIM,Peltier,", "Mode 0,12000,9000,600,"})
-            IO.File.WriteAllLines(Path.Combine(dir, "vellatix_Argus4_ip.ini"), New String() {"cam Initialisation file,", "", "IP,10.1.2.3,"})
-            Notify.TicCmdObj.restoreHardCodedDefaults()
-
-            Dim production As New UpdateProductionDefaults
-            production.updateSetStartingValuesDefault()
-            production.updateDSPparameters()
+            For i As Integer = 0 To 1
+                shipped(i) = IO.File.ReadAllBytes(files(i))
+                Dim lines As String() = IO.File.ReadAllLines(files(i))
+                lines(lines.Length - 1) = values(i)
+                IO.File.WriteAllLines(files(i), lines)
+            Next
+            onDialog(Function(f) TypeOf f Is frmProductionTicBuildType, Sub(f)
+                                                                            f.Controls.Find("txtConfigFile", True)(0).Text = config
+                                                                            click(f, "btnOK")
+                                                                        End Sub)
+            onDialog("frmProductionStartingValuesTest", "btnCancel")
+            click(setup, "btnSetStartingValues")
 
             Dim mode As New ModeParameters
             Dim temperature As New TemperatureParameters
@@ -152,11 +162,14 @@ Public Class FirstSetupTests
             temperature.refresh()
             dsp.refresh()
             Assert.Equal(New Integer() {12000, 9000, 600}, New Integer() {mode.Vfid_mode0, mode.Vskimming_mode0, temperature.Ulis_30deg_ref_val})
-            Assert.Equal(New Integer() {10, 1, 2, 3}, New Integer() {dsp.IP_address_byte0_MSB, dsp.IP_address_byte1, dsp.IP_address_byte2, dsp.IP_address_byte3_LSB})
+            Assert.Equal(New Integer() {127, 0, 0, 2}, New Integer() {dsp.IP_address_byte0_MSB, dsp.IP_address_byte1, dsp.IP_address_byte2, dsp.IP_address_byte3_LSB})
         Finally
-            gui.WorkingDir = workingDir
+            For i As Integer = 0 To 1
+                If shipped(i) IsNot Nothing Then IO.File.WriteAllBytes(files(i), shipped(i))
+            Next
             Notify.TicCmdObj.restoreHardCodedDefaults()
-            Directory.Delete(dir, True)
+            setup.Close()
+            IO.File.Delete(config)
         End Try
     End Sub
 

@@ -177,11 +177,11 @@ Partial Public Class frmEngineering
 			Else
 				' The wait cursor is restored on success and in the exception handler.
 				Cursor.Current = Cursors.WaitCursor
+				' Reload the data store to pick up the current mode and changes to bits 2 and 3 of
+				' stored user settings.
+				modeParams.refresh()
 				'If using FOT13845 camera
 				If TicBuild.Config.model <> "P7150" And TicBuild.Config.model <> "P7050" And TicBuild.Config.model <> "P7040" Then
-
-					' Reload the data store to pick up changes to bits 2 and 3 of stored user settings.
-					modeParams.refresh()
 
 					' On models outside the list, the long or short integration choice for all
 					' four modes is sent in one call, taken from the radio buttons.
@@ -414,8 +414,8 @@ Partial Public Class frmEngineering
 
 			cmbColourThemes.SelectedIndex = settings.ColourTheme
 
-			' BLACK maps to index 0, and any other colour maps to index 1.
-			cmbTextColour.SelectedIndex = IIf(settings.TextColour = DisplaySettings.COLOUR.BLACK, 0, 1)
+			' WHITE maps to index 0, and any other colour maps to index 1.
+			cmbTextColour.SelectedIndex = IIf(settings.TextColour = DisplaySettings.COLOUR.WHITE, 0, 1)
 
 			If TicBuild.Config.model = "P7225" Or TicBuild.Config.model = "P7250" Then
 				' Brightness is stored 1-based and the combo is 0-based, so brightness 1 selects

@@ -89,9 +89,9 @@ Partial Public Class frmEngineering
                     settings.CameraLanguage = DisplaySettings.CAMERA_LANGUAGES.ENGLISH
                 End If
 
-                ' Only index 1 selects white; every other index, including no selection, gives
+                ' Only index 0 selects white; every other index, including no selection, gives
                 ' black.
-                settings.TextColour = CType(IIf(cmbTextColour.SelectedIndex = 1, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK), DisplaySettings.COLOUR)
+                settings.TextColour = CType(IIf(cmbTextColour.SelectedIndex = 0, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK), DisplaySettings.COLOUR)
                 settings.ZoomX2Authorisation = Not chZoomx2.Checked
                 settings.ZoomX4Authorisation = Not chZoomx4.Checked
                 settings.ZoomX2 = False

@@ -165,8 +165,8 @@ Public Class frmProductionTicBuildType
                 Select Case name
                     Case "Colour Theme" : settings.ColourTheme = CInt(value)
                     Case "Brightness" : settings.Brightness = CInt(value)
-                    ' The row holds the list index, where 1 is white.
-                    Case "Text Colour" : settings.TextColour = IIf(CInt(value) = 1, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK)
+                    ' The row holds the list index, where 0 is white.
+                    Case "Text Colour" : settings.TextColour = IIf(CInt(value) = 0, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK)
                 End Select
             Case "Group - Authorisation"
                 Select Case name
