@@ -166,11 +166,10 @@ Public Class MainWindowTests
         Assert.Contains(pic.getImage().Header.DateYears.ToString(), pic.Info)
     End Sub
 
-    <Fact>
-    Public Sub RangeChosenInTheDialogDownloadsEachPicture()
-        clearPanel()
-        cameraHolds(2)
-        Dim answered As Boolean = False
+    ''' <summary>
+    ''' Asks for pictures 1 to last from the camera, answering the range dialog.
+    ''' </summary>
+    Private Shared Sub getImages(ByVal last As Integer)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In New ArrayList(Application.OpenForms)
@@ -178,19 +177,51 @@ Public Class MainWindowTests
                                            f.Invoke(New Action(Sub()
                                                                    CType(f.Controls.Find("radSelectRange", True)(0), RadioButton).Checked = True
                                                                    f.Controls.Find("numImageSelectionStart", True)(0).Text = "1"
-                                                                   f.Controls.Find("numImageSelectionEnd", True)(0).Text = "2"
+                                                                   f.Controls.Find("numImageSelectionEnd", True)(0).Text = last.ToString()
                                                                    CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
                                                                End Sub))
-                                           answered = True
                                            timer.Stop()
                                        End If
                                    Next
                                End Sub
         timer.Start()
         clickMenu("Get images...")
+    End Sub
+
+    <Fact>
+    Public Sub RangeChosenInTheDialogDownloadsEachPicture()
+        clearPanel()
+        cameraHolds(2)
+        getImages(2)
         waitFor(Function() thumbnails().Count = 2 AndAlso Not mainWindow().getCancelLink().Visible)
-        Assert.True(answered)
         Assert.Equal({"Camera Location 1", "Camera Location 2"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
+    End Sub
+
+    ''' <summary>
+    ''' The download's thread shows the bar and the link; they still belong to the window's thread,
+    ''' which paints them and takes the click, posted to the link's window as the mouse's is.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelClickedDuringARangeDownloadStopsIt()
+        clearPanel()
+        Dim held As Integer = Notify.TicCmdObj.getnumPics()
+        cameraHolds(16)
+        getImages(16)
+        waitFor(Function() thumbnails().Count > 0)
+        Dim link As LinkLabel = mainWindow().getCancelLink()
+        Assert.True(link.Visible And mainWindow().getProgressBar().Visible)
+        Assert.False(link.InvokeRequired Or mainWindow().getProgressBar().InvokeRequired)
+        Dim msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim post As Reflection.MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        For Each button As Integer In {&H201, &H202}
+            post.Invoke(Nothing, {link.Handle, [Enum].ToObject(msg, button), New IntPtr(1), New IntPtr(5 << 16 Or 5)})
+        Next
+        waitFor(Function() Not link.Visible)
+        Assert.InRange(thumbnails().Count, 1, 15)
+        ' A full camera takes no more pictures, which other tests capture.
+        While Notify.TicCmdObj.getnumPics() > held
+            Notify.TicCmdObj.eraseDSPImage(held + 1)
+        End While
     End Sub
 
     Private Shared Function control(Of T As Control)(ByVal f As Form, ByVal text As String) As T
@@ -218,6 +249,52 @@ Public Class MainWindowTests
         Assert.Equal(count, Notify.TicCmdObj.getnumPics())
         remote.Close()
         Assert.False(remote.Visible)
+    End Sub
+
+    ''' <summary>
+    ''' One send the camera takes, then one it refuses while calibrating; both end with the main
+    ''' window's bar and label put back, and say how they went. Timers do not tick inside their own
+    ''' tick, so one sends and one answers the boxes.
+    ''' </summary>
+    <Fact>
+    Public Sub SplashSentFromTheMenuSaysHowItWentAndPutsTheBarBack()
+        Dim said As New List(Of String)
+        Dim ends As New List(Of String)
+        Dim answer As New Timer With {.Interval = 100}
+        Dim send As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each f As Form In New ArrayList(Application.OpenForms)
+                                        If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                            said.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                            f.Close()
+                                        ElseIf f.Visible AndAlso f.GetType() Is GetType(Form) AndAlso Not said.Contains(f.Controls(1).Text) Then
+                                            said.Add(f.Controls(1).Text)
+                                        End If
+                                    Next
+                                End Sub
+        AddHandler send.Tick, Sub()
+                                  For Each splash As Form In New ArrayList(Application.OpenForms)
+                                      If Not TypeOf splash Is frmCameraSplash Then Continue For
+                                      send.Stop()
+                                      CType(splash, frmCameraSplash).SplashImage = New Bitmap(320, 240)
+                                      For Each calibrating As Boolean In {False, True}
+                                          If calibrating Then Notify.TicCmdObj.enterCalibration()
+                                          menuItem(splash.Menu.MenuItems, "As Custom Splash").PerformClick()
+                                          ends.Add(mainWindow().getProgressBar().Visible & "|" & mainWindow().getProgInfoBar().Text)
+                                      Next
+                                      splash.Close()
+                                  Next
+                              End Sub
+        answer.Start()
+        send.Start()
+        Try
+            clickMenu("Splash screen...")
+        Finally
+            answer.Stop()
+            Notify.TicCmdObj.simpleExitCal()
+        End Try
+        Assert.Equal({"False|", "False|"}, ends)
+        Assert.Equal({"Custom Splash Sent", New SiLabsException(SiLabsException.Reason.NAK_RECEIVED).ToString()}, said)
     End Sub
 
     <Fact>

@@ -262,7 +262,7 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
     case 12:
         page[0][10] = (uint8_t)((page[0][10] & ~4) | (d[0] ? 4 : 0));
         page[1][1] = d[1]; page[1][2] = d[2]; page[6][7] = d[3]; page[6][8] = d[4]; return 0;
-    case 13: if (getword(d) == 0) return -1; passthrough = getword(d); return 0;
+    case 13: if (getword(d) == 0 || cal_mode) return -1; passthrough = getword(d); return 0;  /* none while calibrating */
     case 14:
         memcpy(&page[3][11], d, 6); memcpy(&page[4][1], d + 6, 6); memcpy(&page[2][8], d + 12, 8);
         page[0][5] = d[20]; page[0][6] = d[21]; page[0][11] = d[22] & 0x3F;

@@ -9,6 +9,7 @@ Public Class frmCameraSplash
     Const SPLASH_WIDTH As Integer = 320
     Const SPLASH_HEIGHT As Integer = 240
     Const QUARTER_ROWS As Integer = SPLASH_HEIGHT \ 4
+    Private LocRM As New Resources.ResourceManager("TIC.LanguageStrings", GetType(gui).Assembly)
 
     Public Sub New()
         MyBase.New()
@@ -43,15 +44,36 @@ Public Class frmCameraSplash
     ''' <summary>
     ''' Camera errors reach the caller as SiLabsException.
     ''' </summary>
-    Public Sub mItmCustomSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mItmCustomSend.Click
+    Public Sub mItmCustomSend_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         sendSplash(True)
     End Sub
 
-    Public Sub mItmDefaultSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mItmDefaultSend.Click
+    Public Sub mItmDefaultSend_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         sendSplash(False)
     End Sub
 
-    Private Sub sendSplash(ByVal customSplash As Boolean)
+    ''' <summary>
+    ''' The Send menu does what First Setup does around the public sends: it says how the send
+    ''' went and puts the main window's bar and label back.
+    ''' </summary>
+    Private Sub mItmSendAs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mItmCustomSend.Click, mItmDefaultSend.Click
+        Try
+            If sendSplash(sender Is mItmCustomSend) Then
+                TicMessage.PopupMsgBox(IIf(sender Is mItmCustomSend, "Custom Splash Sent", "Default Splash Sent"), 1000)
+            End If
+        Catch ex As SiLabsException
+            Cursor.Current = Cursors.Default
+            MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
+        End Try
+        GuiFactory.getInstance().getProgressBar().Visible = False
+        GuiFactory.getInstance().getProgInfoBar().Text = ""
+        GuiFactory.getInstance().Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' False when there is no image to send.
+    ''' </summary>
+    Private Function sendSplash(ByVal customSplash As Boolean) As Boolean
         Dim splash As Bitmap
         Dim quarterData As New ArrayList
         Dim colour As Color
@@ -59,7 +81,7 @@ Public Class frmCameraSplash
 
         If picSplash.Image Is Nothing Then
             MsgBox("No splash image to send.", MsgBoxStyle.Information)
-            Return
+            Return False
         End If
         splash = New Bitmap(picSplash.Image)
 
@@ -81,7 +103,8 @@ Public Class frmCameraSplash
             Notify.TicCmdObj.setSplashScreen(quarter, customSplash, quarterData)
         Next
         Cursor.Current = Cursors.Default
-    End Sub
+        Return True
+    End Function
 
 End Class
 End Namespace

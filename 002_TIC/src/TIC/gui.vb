@@ -136,6 +136,9 @@ Public Class gui
             splash.mainGuiReady()
         End If
         thumbPanel.Show()
+        ' ThumbnailPanel shows the Cancel link and the bar from its download thread. Their windows
+        ' are made here, so they belong to this thread, which paints them and takes the click.
+        Dim made() As IntPtr = {lnkCancel.Handle, progressBar.Handle}
     End Sub
 
     Private Sub showVersionWarning(ByVal imgFormatOK As Boolean)
