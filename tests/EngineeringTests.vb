@@ -183,6 +183,16 @@ Public Class EngineeringTests
         If Not IO.File.Exists(logFile) Then Return ""
         Return IO.File.ReadAllText(logFile)
     End Function
+
+    ''' <summary>
+    ''' Sets the bias enable bit (bit 4 of register D, the high byte of the gain word) in a mode's
+    ''' settings on the camera, the way a legacy setup leaves it.
+    ''' </summary>
+    Private Shared Sub setBiasEnable(ByVal mode As Integer)
+        Dim data As New ArrayList
+        Notify.TicCmdObj.getModeSettings(mode, data)
+        Notify.TicCmdObj.setModeSettings(mode, data(1) * 256 + data(2), data(3) * 256 + data(4), data(5) * 256 + data(6), data(7) * 256 + data(8), &H1000 Or data(10))
+    End Sub
 #End Region
 
 #Region "Calibration"
@@ -225,6 +235,12 @@ Public Class EngineeringTests
             ctl("cmbModeChange").SelectedIndex = 1
             click("btnChangeMode")
             Assert.Equal("Currently in Mode 1", ctl("lblCurrentMode").Text)
+            ' A mode the lists do not hold is still read, on this tab and on the Mode tab.
+            Notify.TicCmdObj.setCameraMode(3)
+            refresh()
+            Assert.Equal("Currently in Mode 3", ctl("lblCurrentMode").Text)
+            ctl("engineeringTab").SelectedTab = CType(ctl("tabMode"), TabPage)
+            ctl("engineeringTab").SelectedTab = CType(ctl("tabCalibration"), TabPage)
             ctl("cmbModeChange").SelectedIndex = 0
             click("btnChangeMode")
             Assert.Equal("Currently in Mode 0", ctl("lblCurrentMode").Text)
@@ -250,6 +266,53 @@ Public Class EngineeringTests
             refresh()
             Assert.Equal(35D, num("numCalibColdTemp"))
             Assert.Equal(65D, num("numCalibHotTemp"))
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The link lost while the calibration is saved: each failing step is reported and the micro
+    ''' reset is still offered.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationLinkLostWhileSavingIsReportedAndTheMicroResetOffered()
+        onTab("tabCalibration", Sub()
+            Dim offered As Boolean = False
+            autoSensitivity(False)
+            answer = Function(f)
+                         If f.Text = "Factory Calibration" AndAlso messages.Contains("Apply Hot Scene") Then
+                             GuiFactory.getInstance().getNotifier().USBConnectionObj.close()
+                         ElseIf TypeOf f Is frmCustomMsgBox Then
+                             offered = True
+                             CType(f.Controls.Find("btnNo", True)(0), Button).PerformClick()
+                             Return True
+                         End If
+                         Return False
+                     End Function
+            Try
+                click("btnFactoryCal")
+            Finally
+                GuiFactory.getInstance().getNotifier().connect(False)
+                Notify.TicCmdObj.simpleExitCal()
+            End Try
+            Assert.Contains("Failed to exit calibration.", messages)
+            Assert.Contains("Failed to read Dead Pixel Count.", messages)
+            Assert.True(offered)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CalibrationAllModesPreviewPutsEachValueUnderItsHeading()
+        onTab("tabCalibration", Sub()
+            Dim data As New ArrayList
+            Notify.TicCmdObj.getModeSettings(1, data)
+            click("cntMnuPreviewAllModesSettingsItmPreview")
+            Dim lines As String() = IO.File.ReadAllLines(gui.WorkingDir & "\TEClessModesSettings.csv")
+            Assert.Equal("MODE,Vfid,Vskim,Tint,Vheat,Gain,INTSK", lines(0))
+            Dim words As New List(Of String)
+            For i As Integer = 1 To 7 Step 2
+                words.Add(CStr(data(i) * 256 + data(i + 1)))
+            Next
+            Assert.StartsWith("1," & String.Join(",", words) & ",", lines(3))
         End Sub)
     End Sub
 
@@ -328,6 +391,7 @@ Public Class EngineeringTests
             setNum("numHorizontalPosition", 18)
             ctl("cmbVerticalFlip").Text = "YES"
             setNum("numTint", 200)
+            setBiasEnable(ctl("cmbModeChange").SelectedIndex)
             click("btnApply")
             click("btnDefaults")
             Assert.Equal(36D, num("numHorizontalPosition"))
@@ -557,6 +621,7 @@ Public Class EngineeringTests
             Dim fid As Decimal = num("FidMode1")
             setNum("FidMode1", fid + 50)
             ctl("cmbGainMode2ModesTab").Text = "2"
+            setBiasEnable(2)
             click("btnModeWrite")
             setNum("FidMode1", fid)
             refresh()

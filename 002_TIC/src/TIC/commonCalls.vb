@@ -93,7 +93,7 @@ Public Class commonCalls
     ''' &lt;&lt; 6 Or 5 = 133.
     ''' </summary>
     Public Function getFpgaRegB(ByRef dataList As ArrayList, ByVal userSelectedGain As String) As Byte
-        Dim databyteVar As Byte
+        Dim databyteVar As Integer
 
         'get Reg D data  - 3rd byte and 4th byte of Mode 
         databyteVar = dataList(9) * 256 + dataList(10)

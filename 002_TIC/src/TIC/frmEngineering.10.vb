@@ -32,10 +32,10 @@ Partial Public Class frmEngineering
         If openFileDialog.ShowDialog() = DialogResult.OK Then
             sr = New System.IO.StreamReader(openFileDialog.FileName)
             While sr.Peek <> -1
-                ' Every non-empty line needs at least two fields, because temp(1) is passed on to
-                ' the group handler.
+                ' A line is read only when it has at least two fields, because temp(1) is passed
+                ' on to the group handler.
                 temp = Split(sr.ReadLine(), ",")
-                If temp(0) <> "" Then
+                If temp(0) <> "" And temp.Length > 1 Then
                     ' "Group - End" closes the group. That line goes to no handler, since str is
                     ' cleared first.
                     If temp(0) = "Group - End" Then
@@ -76,17 +76,17 @@ Partial Public Class frmEngineering
             Dim file As String
             file = gui.WorkingDir & "\" & "vellatix_Argus4_ip.ini"
 
-            Dim sr As New System.IO.StreamReader(file)
-            Dim temp() As String
-            Dim str As String = ""
-            While sr.Peek <> -1
-                temp = Split(sr.ReadLine(), ",")
-                If temp(0) <> "" Then
-                    ' Each line whose first field is not empty must also have a second field.
-                    Network(temp, temp(1))
-                End If
-            End While
-            sr.Close()
+            Using sr As New System.IO.StreamReader(file)
+                Dim temp() As String
+                Dim str As String = ""
+                While sr.Peek <> -1
+                    temp = Split(sr.ReadLine(), ",")
+                    If temp(0) <> "" Then
+                        ' Each line whose first field is not empty must also have a second field.
+                        Network(temp, temp(1))
+                    End If
+                End While
+            End Using
         Catch ex As System.Exception
             ' Any failure while opening or parsing the file is reported under this title,
             ' including a line with only one field.
@@ -428,7 +428,7 @@ Partial Public Class frmEngineering
             Notify.TicCmdObj.getModeSettings(mode, modeSettings)
 
             'Calculate the sensor integration time (and clock pre-scale)
-            Dim INTSK As Byte = (modeSettings(9) * 256) + modeSettings(10)
+            Dim INTSK As Integer = (modeSettings(9) * 256) + modeSettings(10)
             'Assuming the current clock pre-scale is correct, Integration time = (256 * INTSK) + contents of sensor Integration time register 1(0x4F)
             INTSK = INTSK And &HC0
 

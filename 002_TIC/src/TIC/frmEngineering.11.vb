@@ -112,7 +112,11 @@ Partial Public Class frmEngineering
         ' Cancel, or no file at all (res stays Nothing), leaves the file untouched.
         If res = DialogResult.Yes Or res = DialogResult.No Then
             If res = DialogResult.Yes Then
-                PreviewTestFile(testdatafile)
+                ' The viewer is given a copy of its own, so clearing the file below neither pulls
+                ' the data from under it nor fails on the viewer's lock.
+                Dim savedCopy As String = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(testdatafile) & Format(Now, "_yyyyMMdd_HHmmss") & ".csv")
+                File.Copy(testdatafile, savedCopy, True)
+                PreviewTestFile(savedCopy)
             End If
             If File.Exists(testdatafile) Then
                 File.SetAttributes(testdatafile, FileAttributes.Normal) : File.Delete(testdatafile)
@@ -248,8 +252,8 @@ Partial Public Class frmEngineering
                 Else
                     Gain = "1"
                 End If
-                textline = textline & Mode & "," & Vfid & "," & Vheat & "," & _
-                        VSkim & "," & Tint & "," & Gain & "," & INTSKStr & "," & vbCrLf
+                textline = textline & Mode & "," & Vfid & "," & VSkim & "," & _
+                        Tint & "," & Vheat & "," & Gain & "," & INTSKStr & "," & vbCrLf
             Next
             ' A read-only file cannot be deleted, so the attribute is cleared first. Deleting
             ' keeps only the current read, unlike test data, which appends.

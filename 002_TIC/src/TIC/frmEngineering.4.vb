@@ -610,7 +610,9 @@ Partial Public Class frmEngineering
         lblCurrentMode.Text = "Currently in Mode " + modeParams.CurrentMode.ToString
 
         'Mode Calibration
-        cmbModeChange.SelectedIndex = modeParams.CurrentMode
+        ' A mode the combo does not list (mode 3, or mode 2 on two-mode models) leaves the
+        ' selection as it was.
+        If modeParams.CurrentMode < cmbModeChange.Items.Count Then cmbModeChange.SelectedIndex = modeParams.CurrentMode
         Select Case modeParams.CurrentMode
             Case 0
                 numVfid.Counts = modeParams.Vfid_mode0
@@ -654,9 +656,8 @@ Partial Public Class frmEngineering
         End Select
         'TECless Calibration
         If (Utilities.TicBuild.Config.model = "P7150") Or (Utilities.TicBuild.Config.model = "P7050") Or (Utilities.TicBuild.Config.model = "P7040") Then
-            ' This uses cmbModeChange.SelectedIndex, which was set to CurrentMode above, so the
-            ' gain follows the camera's current mode. The index must fit in a byte.
-            cmbGain.Text = common.getGain(CByte(cmbModeChange.SelectedIndex))
+            ' The gain follows the camera's current mode, as the biases above do.
+            cmbGain.Text = common.getGain(CByte(modeParams.CurrentMode))
             ' Only the three TECless models refresh the TECless view from the calibration tab.
             refreshTeclessTab(grpCalibrateBoresight.Text)
         End If

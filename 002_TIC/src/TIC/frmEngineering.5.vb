@@ -96,9 +96,9 @@ Partial Public Class frmEngineering
 
 		chSensitivity_mode_auto.Checked = modeParams.Sensitivity_mode_auto
 		enableModes(Not chSensitivity_mode_auto.Checked)   'Enable the prog. mode selection boxes if Senssitivity is off
-		' Assumes the combo items are indexed by mode number. An index outside the item list
-		' throws ArgumentOutOfRangeException.
-		cmbModes.SelectedIndex = modeParams.CurrentMode
+		' The combo items are indexed by mode number. A mode the combo does not list leaves the
+		' selection as it was.
+		If modeParams.CurrentMode < cmbModes.Items.Count Then cmbModes.SelectedIndex = modeParams.CurrentMode
 
 		' Polling period is controlled by bits 2 and 3 of stored user settings.
 		Dim buildStatus As TicBuildStatus = Notify.TicCmdObj.getBuildStatus

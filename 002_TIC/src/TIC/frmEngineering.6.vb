@@ -17,9 +17,10 @@ Partial Public Class frmEngineering
         Me.Refresh()
 
         ' Settings are sent to the camera first, then made permanent, so the saved copy is the one
-        ' just written.
-        writeDisplaySettings(customer)
-        saveSettings(customer)
+        ' just written. A write that fails is not made permanent.
+        If writeDisplaySettings(customer) Then
+            saveSettings(customer)
+        End If
 
         ' Factory settings are stored but not displayed, so the engineer is told why nothing
         ' changes on screen.
@@ -54,7 +55,7 @@ Partial Public Class frmEngineering
     '*******************************************
     'Set Display Settings in Camera and dsplays errors
     ' - customer parameter determines whether permanent settings go to customer or factory
-    Private Sub writeDisplaySettings(ByVal customer As Boolean)
+    Private Function writeDisplaySettings(ByVal customer As Boolean) As Boolean
         Try
             'start hour glass cursor
             Cursor.Current = Cursors.WaitCursor
@@ -126,6 +127,7 @@ Partial Public Class frmEngineering
             Cursor.Current = Cursors.Default
 
             PopupMsgBox("Acknowledged by Camera.", 1000)
+            Return True
         Catch SlEx As SiLabsException
             ' A NAK from the camera means it rejected a value, so it is shown as out of range
             ' rather than as the raw exception.
@@ -135,7 +137,8 @@ Partial Public Class frmEngineering
                 MsgBox(SlEx.ToString, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, LocRM.GetString("MsgBoxStandardErrorHeader"))
             End If
         End Try
-    End Sub
+        Return False
+    End Function
 
     Public Sub saveSettings(ByVal customer As Boolean)
         Try
@@ -290,7 +293,13 @@ Partial Public Class frmEngineering
                 ' If the query itself fails, wait a second for the DSP to settle, then ask for the
                 ' exit status directly instead.
                 Thread.Sleep(1000)
-                calStatus = TicCmdObj.exitCalibration()
+                Try
+                    calStatus = TicCmdObj.exitCalibration()
+                Catch exitEx As SiLabsException
+                    Cursor.Current = Cursors.Default
+                    Log.write("Failed to exit calibration")
+                    MsgBox("Failed to exit calibration.", Microsoft.VisualBasic.MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Error")
+                End Try
                 If (calStatus = TicCommands.CAL_STATUS.DSP_BUSY Or calStatus = TicCommands.CAL_STATUS.DSP_ERROR) Then
                     Dim errorMessage As String = "Calibration Failed "
                     errorMessage += IIf(calStatus = TicCommands.CAL_STATUS.DSP_BUSY, "due to DSP Busy Timeout", "because there were too many dead pixels.")
@@ -299,22 +308,28 @@ Partial Public Class frmEngineering
             End Try
 
             'Display Dead Pixel Count
-            returnedValue = TicCmdObj.getDeadPixelCount()
-            deadPixelHigh = CInt(returnedValue.Item(1))
-            ' Item(2) and Item(3) form a 16-bit count as high byte then low byte; with Items 1..3
-            ' = 3, 1, 4 the total shown is 3 + (256*1 + 4) = 263.
-            deadPixelLow = CInt(256 * returnedValue.Item(2) + returnedValue.Item(3))
-            deadPixelGroups = CInt(returnedValue.Item(4))
+            Try
+                returnedValue = TicCmdObj.getDeadPixelCount()
+                deadPixelHigh = CInt(returnedValue.Item(1))
+                ' Item(2) and Item(3) form a 16-bit count as high byte then low byte; with Items 1..3
+                ' = 3, 1, 4 the total shown is 3 + (256*1 + 4) = 263.
+                deadPixelLow = CInt(256 * returnedValue.Item(2) + returnedValue.Item(3))
+                deadPixelGroups = CInt(returnedValue.Item(4))
 
-            PopupMsgBox("Retrieving Dead Pixel Count", 2000)
+                PopupMsgBox("Retrieving Dead Pixel Count", 2000)
 
-            ' A non-zero Item(0) is a DSP error status; the counts above are still parsed but not
-            ' shown.
-            If returnedValue.Item(0) = 0 Then
-                MsgBox("Dead Pixel Count = " & CStr(deadPixelHigh + deadPixelLow) & vbCrLf & "Dead Pixel Groups = " & CStr(deadPixelGroups), MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Dead Pixel Count")
-            Else
-                MsgBox("DSP error: dead pixel count could not be returned.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Dead Pixel Count")
-            End If
+                ' A non-zero Item(0) is a DSP error status; the counts above are still parsed but not
+                ' shown.
+                If returnedValue.Item(0) = 0 Then
+                    MsgBox("Dead Pixel Count = " & CStr(deadPixelHigh + deadPixelLow) & vbCrLf & "Dead Pixel Groups = " & CStr(deadPixelGroups), MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Dead Pixel Count")
+                Else
+                    MsgBox("DSP error: dead pixel count could not be returned.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Dead Pixel Count")
+                End If
+            Catch EX As SiLabsException
+                Cursor.Current = Cursors.Default
+                Log.write("Failed to read Dead Pixel Count")
+                MsgBox("Failed to read Dead Pixel Count.", Microsoft.VisualBasic.MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Dead Pixel Count")
+            End Try
             ' Every calibration that gets past the early exits ends with a micro reset, even if a
             ' failure message was shown.
             btnResetMicro_Click(Nothing, Nothing)

@@ -231,6 +231,8 @@ Partial Public Class frmEngineering
                 MsgBox(ex1.ToString, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
             End Try
         End If
+        frmMsgBox.Dispose()
+        frmCameraPowerupMsgBox.Dispose()
     End Sub
     Private Sub btnEraseDSP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEraseDSP.Click
         Dim userwait As New frmUserMessageSecondsTimeout
