@@ -34,116 +34,120 @@ Partial Public Class frmEngineering
 
         If GenerateInitFile.ShowDialog = DialogResult.OK Then
 
+            Dim DSPParameterWrite As System.IO.StreamWriter = Nothing
             Try
 
-                Using DSPParameterWrite As New System.IO.StreamWriter(GenerateInitFile.FileName)
+                DSPParameterWrite = New System.IO.StreamWriter(GenerateInitFile.FileName)
 
-                    writeHeaderCSV(DSPParameterWrite, GenerateInitFile.FileName)
+                writeHeaderCSV(DSPParameterWrite, GenerateInitFile.FileName)
 
-                    DSPParameterWrite.WriteLine()
-                    DSPParameterWrite.WriteLine("Parameter,Setting,Auto generated comment,")
-                    DSPParameterWrite.WriteLine()
+                DSPParameterWrite.WriteLine()
+                DSPParameterWrite.WriteLine("Parameter,Setting,Auto generated comment,")
+                DSPParameterWrite.WriteLine()
 
-                    ' Each section opens with "Group - <caption>," and closes with "Group - End,".
-                    ' Every row ends with a comma to keep the column layout.
-                    DSPParameterWrite.WriteLine("Group - " & grpShowOnCameraDisplay.Text & ",")
-                    ' Boolean concatenation writes "True" or "False", which the reader converts back.
-                    DSPParameterWrite.WriteLine(chDateTimeVisible.Text & "," & chDateTimeVisible.Checked & ",")
-                    DSPParameterWrite.WriteLine(chSpotTempVisible.Text & "," & chSpotTempVisible.Checked & ",")
-                    DSPParameterWrite.WriteLine(chAmbTempVisible.Text & "," & chAmbTempVisible.Checked & ",")
-                    DSPParameterWrite.WriteLine(chTempBarVisible.Text & "," & chTempBarVisible.Checked & ",")
-                    DSPParameterWrite.WriteLine(chSplash.Text & "," & chSplash.Checked & ",")
-                    DSPParameterWrite.WriteLine(chUSDate.Text & "," & chUSDate.Checked & ",")
-                    DSPParameterWrite.WriteLine(chZoomx2.Text & "," & chZoomx2.Checked & ",")
-                    DSPParameterWrite.WriteLine(chZoomx4.Text & "," & chZoomx4.Checked & ",")
-                    DSPParameterWrite.WriteLine(chButtonMenu.Text & "," & chButtonMenu.Checked & ",")
+                ' Each section opens with "Group - <caption>," and closes with "Group - End,".
+                ' Every row ends with a comma to keep the column layout.
+                DSPParameterWrite.WriteLine("Group - " & grpShowOnCameraDisplay.Text & ",")
+                ' Boolean concatenation writes "True" or "False", which the reader converts back.
+                DSPParameterWrite.WriteLine(chDateTimeVisible.Text & "," & chDateTimeVisible.Checked & ",")
+                DSPParameterWrite.WriteLine(chSpotTempVisible.Text & "," & chSpotTempVisible.Checked & ",")
+                DSPParameterWrite.WriteLine(chAmbTempVisible.Text & "," & chAmbTempVisible.Checked & ",")
+                DSPParameterWrite.WriteLine(chTempBarVisible.Text & "," & chTempBarVisible.Checked & ",")
+                DSPParameterWrite.WriteLine(chSplash.Text & "," & chSplash.Checked & ",")
+                DSPParameterWrite.WriteLine(chUSDate.Text & "," & chUSDate.Checked & ",")
+                DSPParameterWrite.WriteLine(chZoomx2.Text & "," & chZoomx2.Checked & ",")
+                DSPParameterWrite.WriteLine(chZoomx4.Text & "," & chZoomx4.Checked & ",")
+                DSPParameterWrite.WriteLine(chButtonMenu.Text & "," & chButtonMenu.Checked & ",")
 
-                    DSPParameterWrite.WriteLine("Group - End,")
-                    DSPParameterWrite.WriteLine()
+                DSPParameterWrite.WriteLine("Group - End,")
+                DSPParameterWrite.WriteLine()
 
-                    DSPParameterWrite.WriteLine("Group - " & grpScreenColourSettings.Text & ",")
-                    Dim Loopint As Integer
-                    ' The selected index goes in column 2, and the legend fills column 3. The first
-                    ' legend entry shares this row, and each later item gets its own ",,n - name,"
-                    ' row.
-                    DSPParameterWrite.Write(lblColourTheme.Text & "," & cmbColourThemes.SelectedIndex)
-                    DSPParameterWrite.WriteLine("," + "0 - " & cmbColourThemes.Items(0) & ",")
-                    For Loopint = 1 To cmbColourThemes.Items.Count - 1
+                DSPParameterWrite.WriteLine("Group - " & grpScreenColourSettings.Text & ",")
+                Dim Loopint As Integer
+                ' The selected index goes in column 2, and the legend fills column 3. The first
+                ' legend entry shares this row, and each later item gets its own ",,n - name,"
+                ' row.
+                DSPParameterWrite.Write(lblColourTheme.Text & "," & cmbColourThemes.SelectedIndex)
+                DSPParameterWrite.WriteLine("," + "0 - " & cmbColourThemes.Items(0) & ",")
+                For Loopint = 1 To cmbColourThemes.Items.Count - 1
 
-                        DSPParameterWrite.WriteLine(",," & Convert.ToString(Loopint) & " - " & cmbColourThemes.Items(Loopint) & ",")
+                    DSPParameterWrite.WriteLine(",," & Convert.ToString(Loopint) & " - " & cmbColourThemes.Items(Loopint) & ",")
 
-                    Next
+                Next
 
-                    ' Brightness is stored 1-based and the reader at 330 subtracts 1 again. For
-                    ' example, index 2 writes "Brightness,3,".
-                    DSPParameterWrite.WriteLine(lblBrightness.Text & "," & cmbBrightness.SelectedIndex + 1 & ",")
-                    ' The value written is a DisplaySettings.COLOUR member rather than the list index:
-                    ' index 0 writes WHITE and any other index writes BLACK. The reader at 334 assigns
-                    ' the stored value straight to SelectedIndex.
-                    DSPParameterWrite.Write(lblTextColour.Text & "," & IIf(cmbTextColour.SelectedIndex = 0, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK))
-                    DSPParameterWrite.WriteLine("," + "0 - " & cmbTextColour.Items(0) & ",")
-                    For Loopint = 1 To cmbTextColour.Items.Count - 1
+                ' Brightness is stored 1-based and the reader at 330 subtracts 1 again. For
+                ' example, index 2 writes "Brightness,3,".
+                DSPParameterWrite.WriteLine(lblBrightness.Text & "," & cmbBrightness.SelectedIndex + 1 & ",")
+                ' The value written is a DisplaySettings.COLOUR member rather than the list index:
+                ' index 0 writes WHITE and any other index writes BLACK. The reader at 334 assigns
+                ' the stored value straight to SelectedIndex.
+                DSPParameterWrite.Write(lblTextColour.Text & "," & IIf(cmbTextColour.SelectedIndex = 0, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK))
+                DSPParameterWrite.WriteLine("," + "0 - " & cmbTextColour.Items(0) & ",")
+                For Loopint = 1 To cmbTextColour.Items.Count - 1
 
-                        DSPParameterWrite.WriteLine(",," & Convert.ToString(Loopint) & " - " & cmbTextColour.Items(Loopint) & ",")
+                    DSPParameterWrite.WriteLine(",," & Convert.ToString(Loopint) & " - " & cmbTextColour.Items(Loopint) & ",")
 
-                    Next
+                Next
 
-                    DSPParameterWrite.WriteLine("Group - End,")
-                    DSPParameterWrite.WriteLine()
+                DSPParameterWrite.WriteLine("Group - End,")
+                DSPParameterWrite.WriteLine()
 
-                    'Authorisation
-                    DSPParameterWrite.WriteLine("Group - " & grpAuthorisation.Text & ",")
-                    DSPParameterWrite.WriteLine(chAuthZoomx2.Text & "," & chAuthZoomx2.Checked & ",")
-                    DSPParameterWrite.WriteLine(chAuthZoomx4.Text & "," & chAuthZoomx4.Checked & ",")
-                    DSPParameterWrite.WriteLine(chAuthSpot.Text & "," & chAuthSpot.Checked & ",")
-                    DSPParameterWrite.WriteLine(chAuthDate.Text & "," & chAuthDate.Checked & ",")
-                    DSPParameterWrite.WriteLine(chAuthAmbient.Text & "," & chAuthAmbient.Checked & ",")
-                    DSPParameterWrite.WriteLine(chModeSymbolAuthorisation.Text & "," & chModeSymbolAuthorisation.Checked & ",")
-                    DSPParameterWrite.WriteLine(chIRColourSchemeAuthorisation.Text & "," & chIRColourSchemeAuthorisation.Checked & ",")
-                    DSPParameterWrite.WriteLine(chIRImageScrollAuthorisation.Text & "," & chIRImageScrollAuthorisation.Checked & ",")
-                    DSPParameterWrite.WriteLine(chZoomImageScrollAuth.Text & "," & chZoomImageScrollAuth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chButtonMenuAuth.Text & "," & chButtonMenuAuth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chDemoModeAuth.Text & "," & chDemoModeAuth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chUnallocated4Auth.Text & "," & chUnallocated4Auth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chUnallocated5Auth.Text & "," & chUnallocated5Auth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chUnallocated6Auth.Text & "," & chUnallocated6Auth.Checked & ",")
-                    DSPParameterWrite.WriteLine(chUnallocated7Auth.Text & "," & chUnallocated7Auth.Checked & ",")
+                'Authorisation
+                DSPParameterWrite.WriteLine("Group - " & grpAuthorisation.Text & ",")
+                DSPParameterWrite.WriteLine(chAuthZoomx2.Text & "," & chAuthZoomx2.Checked & ",")
+                DSPParameterWrite.WriteLine(chAuthZoomx4.Text & "," & chAuthZoomx4.Checked & ",")
+                DSPParameterWrite.WriteLine(chAuthSpot.Text & "," & chAuthSpot.Checked & ",")
+                DSPParameterWrite.WriteLine(chAuthDate.Text & "," & chAuthDate.Checked & ",")
+                DSPParameterWrite.WriteLine(chAuthAmbient.Text & "," & chAuthAmbient.Checked & ",")
+                DSPParameterWrite.WriteLine(chModeSymbolAuthorisation.Text & "," & chModeSymbolAuthorisation.Checked & ",")
+                DSPParameterWrite.WriteLine(chIRColourSchemeAuthorisation.Text & "," & chIRColourSchemeAuthorisation.Checked & ",")
+                DSPParameterWrite.WriteLine(chIRImageScrollAuthorisation.Text & "," & chIRImageScrollAuthorisation.Checked & ",")
+                DSPParameterWrite.WriteLine(chZoomImageScrollAuth.Text & "," & chZoomImageScrollAuth.Checked & ",")
+                DSPParameterWrite.WriteLine(chButtonMenuAuth.Text & "," & chButtonMenuAuth.Checked & ",")
+                DSPParameterWrite.WriteLine(chDemoModeAuth.Text & "," & chDemoModeAuth.Checked & ",")
+                DSPParameterWrite.WriteLine(chUnallocated4Auth.Text & "," & chUnallocated4Auth.Checked & ",")
+                DSPParameterWrite.WriteLine(chUnallocated5Auth.Text & "," & chUnallocated5Auth.Checked & ",")
+                DSPParameterWrite.WriteLine(chUnallocated6Auth.Text & "," & chUnallocated6Auth.Checked & ",")
+                DSPParameterWrite.WriteLine(chUnallocated7Auth.Text & "," & chUnallocated7Auth.Checked & ",")
 
-                    DSPParameterWrite.WriteLine("Group - End,")
-                    DSPParameterWrite.WriteLine()
+                DSPParameterWrite.WriteLine("Group - End,")
+                DSPParameterWrite.WriteLine()
 
-                    'Misc
-                    DSPParameterWrite.WriteLine("Group - Misc,")
-                    ' The reader checks for the literal "Celsius", so this text must stay in step with
-                    ' it.
-                    DSPParameterWrite.WriteLine(grpTempUnits.Text & "," & IIf(optCelUnits.Checked = True, "Celsius", "Fahrenheit") & ",")
-                    If optLanguageEnglish.Checked = True Then
+                'Misc
+                DSPParameterWrite.WriteLine("Group - Misc,")
+                ' The reader checks for the literal "Celsius", so this text must stay in step with
+                ' it.
+                DSPParameterWrite.WriteLine(grpTempUnits.Text & "," & IIf(optCelUnits.Checked = True, "Celsius", "Fahrenheit") & ",")
+                If optLanguageEnglish.Checked = True Then
 
-                        DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageEnglish.Text & ",")
+                    DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageEnglish.Text & ",")
 
-                    ElseIf optLanguageFrench.Checked = True Then
+                ElseIf optLanguageFrench.Checked = True Then
 
-                        DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageFrench.Text & ",")
+                    DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageFrench.Text & ",")
 
-                    ElseIf optLanguageGerman.Checked = True Then
+                ElseIf optLanguageGerman.Checked = True Then
 
-                        DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageGerman.Text & ",")
+                    DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageGerman.Text & ",")
 
-                    Else
+                Else
 
-                        DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageOther.Text & ",")
+                    DSPParameterWrite.WriteLine(grpCameraLanguage.Text & "," & optLanguageOther.Text & ",")
 
-                    End If
+                End If
 
-                    DSPParameterWrite.WriteLine("Group - End,")
+                DSPParameterWrite.WriteLine("Group - End,")
 
-                    ' The output is only complete once End Using flushes and closes the writer; a
-                    ' step above that throws closes it too.
-                End Using
+                ' The output is only complete once Close flushes the writer.
+                DSPParameterWrite.Close()
 
             Catch ex As Exception
 
                 MessageBox.Show(ex.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Finally
+                ' A step that throws leaves the file closed too.
+                If DSPParameterWrite IsNot Nothing Then DSPParameterWrite.Close()
 
             End Try
 
@@ -156,7 +160,9 @@ Partial Public Class frmEngineering
 
         Dim dspPars As DSPParameters = New DSPParameters
       
-        ' Only SiLabsException is caught here. A file error propagates to the caller.
+        ' Only SiLabsException is caught here. A file error propagates to the caller, with the
+        ' file closed.
+        Dim DSPParameterWrite As System.IO.StreamWriter = Nothing
         Try
             dspPars.refresh()
 
@@ -165,25 +171,28 @@ Partial Public Class frmEngineering
             ' copy.
             filename = gui.WorkingDir & "\" & "vellatix_Argus4_ip.ini"
 
-            Using DSPParameterWrite As New System.IO.StreamWriter(filename)
+            DSPParameterWrite = New System.IO.StreamWriter(filename)
 
-                writeHeaderCSV(DSPParameterWrite, filename)
+            writeHeaderCSV(DSPParameterWrite, filename)
 
-                DSPParameterWrite.WriteLine()
-                ' This writes "IP,a.b.c.d,". Network splits the second column on "." into four bytes.
-                DSPParameterWrite.WriteLine("IP," _
-                                            & Convert.ToString(dspPars.IP_address_byte0_MSB) & "." _
-                                            & Convert.ToString(dspPars.IP_address_byte1) & "." _
-                                            & Convert.ToString(dspPars.IP_address_byte2) & "." _
-                                            & Convert.ToString(dspPars.IP_address_byte3_LSB) & ",")
+            DSPParameterWrite.WriteLine()
+            ' This writes "IP,a.b.c.d,". Network splits the second column on "." into four bytes.
+            DSPParameterWrite.WriteLine("IP," _
+                                        & Convert.ToString(dspPars.IP_address_byte0_MSB) & "." _
+                                        & Convert.ToString(dspPars.IP_address_byte1) & "." _
+                                        & Convert.ToString(dspPars.IP_address_byte2) & "." _
+                                        & Convert.ToString(dspPars.IP_address_byte3_LSB) & ",")
 
-            End Using
+            DSPParameterWrite.Close()
 
         Catch e As SiLabsException
 
             Cursor.Current = Cursors.Default
             MsgBox(e.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
             Return
+
+        Finally
+            If DSPParameterWrite IsNot Nothing Then DSPParameterWrite.Close()
 
         End Try
 
