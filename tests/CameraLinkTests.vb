@@ -24,11 +24,36 @@ Public Class CameraLinkTests
 
     <Fact>
     Public Sub ConnectChecksTheCameraIdentity()
-        connect()
+        Assert.True(connect().isConnected())
         Dim link As UsbConnection = notifier().USBConnectionObj
         Assert.Equal("0x0FD3", link.eepromGetVendorID())
         Assert.Equal("0x0103", link.eepromGetProductID())
         Assert.Equal("P7150", Config.model)
+        ' The eeprom close lets the handle go, and the next connect opens another.
+        link.eepromClose()
+        Assert.Throws(Of SiLabsException)(Function() link.eepromGetVendorID())
+        connect()
+    End Sub
+
+    ''' <summary>
+    ''' The driver read adds what is queued after what the list holds; nothing queued adds nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ReadAddsTheQueuedBytesToTheList()
+        connect()
+        Dim link As UsbConnection = notifier().USBConnectionObj
+        Dim got As New ArrayList(New Byte() {7})
+        link.readData(got)
+        Assert.Equal(1, got.Count)
+        ' cmd 85 framed as UsbIOWrapper frames it: STX, length 0, id 1, type 85, ETX, XOR 85 and 255 - 85
+        link.writeData(New ArrayList(New Byte() {2, 0, 0, 0, 1, 85, 3, 85, 170}))
+        link.readData(got)
+        Assert.Equal(New Object() {CByte(7), CByte(2), CByte(0), CByte(0), CByte(4), CByte(1), CByte(6), CByte(&H1B)}, got.GetRange(0, 8).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CameraGoesBackToVideo()
+        connect().showVideoOnCam()
     End Sub
 
     <Fact>

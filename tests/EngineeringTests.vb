@@ -696,7 +696,8 @@ Public Class EngineeringTests
 
     ''' <summary>
     ''' The upload validates the file and sends it block by block, each burnt for 5 s; two blocks
-    ''' acknowledged show the run, then Cancel stops it, leaving the program still incomplete.
+    ''' acknowledged show the run, then Cancel stops it, leaving the program still incomplete. A file
+    ''' whose segment lies outside the image fails first, and the form takes the next file.
     ''' </summary>
     <Fact>
     Public Sub SystemEraseDspIsReportedAndUploadSendsTheFileBlockByBlock()
@@ -704,6 +705,9 @@ Public Class EngineeringTests
         Dim hexFile As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".hex")
         ' The segment record (0x9000 is segment 0), one data record and the end record.
         IO.File.WriteAllLines(hexFile, New String() {":020000049000" & hexSum("020000049000"), ":0400000001020304" & hexSum("0400000001020304"), ":00000001FF"})
+        Dim outside As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".hex")
+        IO.File.WriteAllLines(outside, New String() {":02000004A000" & hexSum("02000004A000"), ":0400000001020304" & hexSum("0400000001020304"), ":00000001FF"})
+        Dim giveUp As Date = Date.Now.AddMinutes(2)
         Dim counted As String = Nothing
         Dim stage As Integer = 0
         Try
@@ -720,25 +724,29 @@ Public Class EngineeringTests
             Assert.DoesNotContain("No Errors", ctl("txtErrorStatus").Text)
 
             answer = Function(f)
-                         If fileDialog(f, hexFile) Then Return True
+                         If fileDialog(f, IIf(stage = 1, outside, hexFile)) Then Return True
                          If Not TypeOf f Is frmDSPupgrade Then Return False
                          Dim status As String = f.Controls.Find("txtDspCodeUpload", True)(0).Text
-                         Dim steps As String() = {"", "File validation...PASSED", "Status: Sending block 3 of 32 [retries 0]"}
-                         Dim buttons As String() = {"picLoadDspImageFile", "picSendDspImage", "PicCancel"}
+                         Dim steps As String() = {"", "File validation...FAILED", "File validation...PASSED", "Status: Sending block 3 of 32 [retries 0]"}
+                         Dim buttons As String() = {"picLoadDspImageFile", "picLoadDspImageFile", "picSendDspImage", "PicCancel"}
                          ' The validation still works after its PASSED text, until it puts the cursor back.
-                         If stage < 3 AndAlso (stage > 0 Or Not status.Contains("...")) AndAlso status.StartsWith(steps(stage)) AndAlso (stage <> 1 OrElse f.Cursor Is Cursors.Default) Then
+                         If stage < 4 AndAlso (stage > 0 Or Not status.Contains("...")) AndAlso status.StartsWith(steps(stage)) AndAlso (stage Mod 3 = 0 OrElse f.Cursor Is Cursors.Default) AndAlso f.Controls.Find(buttons(stage), True)(0).Enabled Then
                              Dim pic As Control = f.Controls.Find(buttons(stage), True)(0)
                              f.BeginInvoke(Sub() clickControl(pic))
                              stage += 1
+                         ElseIf Date.Now > giveUp Then
+                             ' A form stuck short of the next step is closed, so the test ends.
+                             f.Close()
                          End If
                          Return True
                      End Function
             click("btnNewDspCode")
-            Assert.Equal(3, stage)
+            Assert.Equal(4, stage)
             refresh()
             Assert.DoesNotContain("No Errors", ctl("txtErrorStatus").Text)
         Finally
             IO.File.Delete(hexFile)
+            IO.File.Delete(outside)
             finish()
         End Try
     End Sub

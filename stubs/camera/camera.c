@@ -233,7 +233,7 @@ static int params(int cmd)
     case 83: case 91: case 93: case 94: case 95: return 1;
     case 7: case 13: case 27: case 32: case 33: case 34: case 36: case 40: case 42: case 53: case 54:
     case 67: return 2;
-    case 87: return 3;
+    case 44: case 87: return 3;
     case 17: case 45: case 89: return 4;
     case 12: case 24: return 5;
     case 20: case 35: return 6;
@@ -243,7 +243,7 @@ static int params(int cmd)
     case 5: return 17;
     case 14: return 26;
     case 10: case 84: return 0;      /* pass-through frames, checked separately */
-    case 38: case 44: return -2;     /* two forms */
+    case 38: return -2;              /* two forms */
     default: return -1;
     }
 }
@@ -256,7 +256,6 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
     int p = params(cmd), m = build[9] & 3;
     if (p == -1 || (p >= 0 && n != p)) return -1;
     if (cmd == 38 && n != 1 && n != 2) return -1;
-    if (cmd == 44 && n != 3 && n != 4) return -1;
     switch (cmd) {
     case 1: memcpy(r, build, 14); return 14;
     case 2: case 8: case 15: case 47: case 48: return 0;
@@ -338,10 +337,9 @@ static int command(int cmd, const uint8_t *d, int n, uint8_t *r)
         pics[npics] = (picture){next_id, rtc_now(), 30 + (int)(next_id % 40), 22, 100};
         next_id++; npics++; return 0;
     }
-    case 44:
-        if (n == 3 && d[0] == 0 && (d[1] != 1 || d[2] < 1 || d[2] > npics)) return -1;
-        if (n == 3 && d[0] > 2) return -1;
-        return 0;
+    case 44:                        /* [0, 0, x] video, [0, 1, n] picture n, [1 or 2, 1, 0] splash */
+        if (d[0] == 0 && (d[1] > 1 || (d[1] == 1 && (d[2] < 1 || d[2] > npics)))) return -1;
+        return d[0] > 2 ? -1 : 0;
     case 45:
         if (d[0] == 1 || d[0] == 2) { splash &= ~d[0]; return 0; }
         if (d[2] == 1) { npics = 0; splash = 0; return 0; }

@@ -126,7 +126,7 @@ int SI_SetFlowControl(int32_t h, uint8_t cts, uint8_t rts, uint8_t dtr, uint8_t 
 
 int CP210x_GetNumDevices(int32_t *n) { return SI_GetNumDevices(n); }
 int CP210x_Open(int32_t index, int32_t *h) { return SI_Open(index, h); }
-int CP210x_Close(int32_t *h) { return SI_Close(*h); }
+int CP210x_Close(int32_t h) { return SI_Close(h); }
 int CP210x_Reset(int32_t h) { LOCKED(do_close(h)); }       /* the device re-enumerates */
 int CP210x_SetVid(int32_t h, uint16_t v) { LOCKED(valid(h) ? (cam_set_vid(v), OK) : INVALID_HANDLE); }
 int CP210x_SetPid(int32_t h, uint16_t v) { LOCKED(valid(h) ? (cam_set_pid(v), OK) : INVALID_HANDLE); }

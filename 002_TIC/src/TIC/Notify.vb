@@ -18,6 +18,7 @@ Public Class Notify
     Shared cmd As TicCommands
     Private m_enableUSBEventListener As Boolean = True
     Private LocRM As New System.Resources.ResourceManager("TIC.LanguageStrings", GetType(gui).Assembly)
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 #Region " Windows Form Designer generated code "
 
     Public Sub New()
@@ -83,6 +84,12 @@ Public Class Notify
         Try
             ' Change the mouse icon to hour glass
             Me.Cursor = Cursors.WaitCursor
+            ' The link before this one lets its handle go first; a handle the eeprom calls have
+            ' already closed cannot be closed again and is left.
+            Try
+                If Not (usbIO Is Nothing) Then usbIO.dispose()
+            Catch ex As SiLabsException
+            End Try
             usbConn = New UsbSiLabs()
             usbIO = New UsbIOWrapper(usbConn)
             Notify.cmd = New TicCommands(usbIO)
@@ -147,6 +154,8 @@ Public Class Notify
             ' not caught, but Finally still runs.
             Select Case ex.getReason
                 Case SiLabsException.Reason.SI_DEVICE_NOT_FOUND
+                    ' A camera that was opened but not recognised is closed again.
+                    If Not (usbIO Is Nothing) Then usbIO.dispose()
                     ConnectionState.CurrentState = ConnectionState.State.disconnected
                     GuiFactory.getInstance().EnableCameraFeatures(False, True)
                 Case SiLabsException.Reason.READ_TIME_OUT
@@ -245,8 +254,12 @@ Public Class Notify
                 tmpIcon = New Bitmap(Me.imageList.Images(0))
         End Select
 
-        ' Every state case above must assign tmpIcon before this line uses it.
-        GuiFactory.getInstance().statusBarConnectInfo.Icon = Icon.FromHandle(tmpIcon.GetHicon())
+        ' Every state case above must assign tmpIcon before this line uses it. The panel keeps a
+        ' copy of the icon, so the handle and the bitmap are let go.
+        Dim iconHandle As IntPtr = tmpIcon.GetHicon()
+        GuiFactory.getInstance().statusBarConnectInfo.Icon = CType(Icon.FromHandle(iconHandle).Clone(), Icon)
+        DestroyIcon(iconHandle)
+        tmpIcon.Dispose()
     End Sub
 
     'Added this override because we want to listen to the usb

@@ -895,7 +895,7 @@ Namespace TIC
             writePayload.Add(0)
             writePayload.Add(0)
             ' just a dummy command to have 3 parameters and close payload
-            writePayload.Add(writePayload.Add(1))
+            writePayload.Add(1)
             Log.writeHeader("showVideoOnCam")
             usbIO.writeRead(writePayload, readPayload, 2, False, 1)
 
@@ -1564,7 +1564,7 @@ Namespace TIC
 
         Public Function isConnected() As Boolean
 
-            Return (usbIO Is Nothing)
+            Return Not (usbIO Is Nothing)
 
         End Function
 
@@ -1623,7 +1623,7 @@ Namespace TIC
             usbIO.readData(writePayload, 84, False, 1)
 
             For I = 0 To writePayload.Count - 1
-                returnedStatus.Add(writePayload)
+                returnedStatus.Add(writePayload(I))
             Next
             ' Waits until 5 s after the timer started before asking for the upload result, which
             ' is appended last.

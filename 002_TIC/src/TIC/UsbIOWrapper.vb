@@ -238,7 +238,6 @@ Public Class UsbIOWrapper
         If waitSeconds <= 0 Then waitSeconds = DEFAULT_WAIT_SECONDS
         Do While received.Count < count
             If conn.getReadQueueLength() >= 1 Then
-                ' UsbSiLabs.readData fills only an empty list.
                 chunk = New ArrayList
                 conn.readData(chunk)
                 received.AddRange(chunk)

@@ -16,6 +16,7 @@ Public Class frmDSPupgrade
 #Region " C Win32 structures, etc. "
     ' API for extracting the number of icons, etc.
     Private Declare Function ExtractIconEx Lib "shell32.dll" Alias "ExtractIconExA" (ByVal lpszFile As String, ByVal nIconIndex As Integer, ByRef phiconLarge As IntPtr, ByRef phiconSmall As IntPtr, ByVal nIcons As Integer) As Integer
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 #End Region ' C Win32 structures, etc
 
@@ -117,8 +118,8 @@ Public Class frmDSPupgrade
     End Sub
 
     Private Sub PicCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicCancel.Click
-        ' A worker field stays set until its run completes without error or cancellation; while it
-        ' is set, this button requests cancellation instead of closing the form.
+        ' A worker field stays set until its run completes; while it is set, this button requests
+        ' cancellation instead of closing the form.
         If (Not threadSendDspImage Is Nothing) Then
             TicMessage.PopupMsgBox(LocRM.GetString("CancelPending"), 1000)
             threadSendDspImage.CancelAsync()
@@ -157,6 +158,10 @@ Public Class frmDSPupgrade
         If (Not e.Error Is Nothing) Then
             ' An error occured on the send thread
             MessageBox.Show(e.Error.Message)
+            threadSendDspImage = Nothing
+            Me.Cursor = Cursors.Default
+            txtDspCodeUpload.Text = "*** DSP Code Upload FAILED ***"
+            enableControls(picSendDspImage, True)
         ElseIf (e.Cancelled) Then
             MessageBox.Show("Cancelled")
         Else
@@ -184,6 +189,12 @@ Public Class frmDSPupgrade
         If (Not e.Error Is Nothing) Then
             ' An error occured on the validation thread
             MessageBox.Show(e.Error.Message)
+            threadValidateDspImageFile = Nothing
+            m_dspImageFileLoaded = False
+            picSendDspImage.Enabled = True
+            txtDspCodeUpload.Text = "File validation...FAILED"
+            Me.Cursor = Cursors.Default
+            enableControls(picLoadDspImageFile, True)
         ElseIf (e.Cancelled) Then
             MessageBox.Show("Cancelled")
         Else
@@ -214,15 +225,19 @@ Public Class frmDSPupgrade
         ' Each call fetches one icon: the buttons use the large handle and the arrow uses the
         ' small one.
         picLoadDspImageFile.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
+        DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
         ExtractIconEx("%SystemRoot%\system32\shell32.dll", 123, phIconLarge, phIconSmall, 1)
         PicDownArrow.Image = System.Drawing.Icon.FromHandle(phIconSmall).ToBitmap
+        DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
         ExtractIconEx("%SystemRoot%\system32\shell32.dll", 12, phIconLarge, phIconSmall, 1)
         picSendDspImage.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
+        DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
         ExtractIconEx("%SystemRoot%\system32\shell32.dll", 131, phIconLarge, phIconSmall, 1)
         PicCancel.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
+        DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
         ' set up the tooltips for the form explaining the buttons
         ToolTip.SetToolTip(picLoadDspImageFile, "Load in code file for uploading to DSP")
@@ -234,13 +249,34 @@ Public Class frmDSPupgrade
 
     ' ************************** Local Private Sub-routines *************************
 
+    Delegate Sub enableControlsCallBack(ByVal pictureBoxSelect As PictureBox, ByVal enable As [Boolean])
     Private Sub enableControls(ByVal pictureBoxSelect As PictureBox, ByVal enable As [Boolean])
         ' Load and the menu are always switched; Send is switched only when it is the box passed
         ' in.
+        If Me.InvokeRequired Then
+            Me.Invoke(New enableControlsCallBack(AddressOf enableControls), New Object() {pictureBoxSelect, enable})
+            Exit Sub
+        End If
         picLoadDspImageFile.Enabled = enable
         mnuMain.Enabled = enable
         If pictureBoxSelect Is picSendDspImage Then
             picSendDspImage.Enabled = enable
+        End If
+    End Sub
+
+    Delegate Sub setOnFormThreadCallBack(ByVal target As Object, ByVal propertyName As String, ByVal value As Object)
+    Delegate Function msgBoxCallBack(ByVal prompt As Object, ByVal buttons As MsgBoxStyle, ByVal title As Object) As MsgBoxResult
+    Delegate Function messageBoxCallBack(ByVal text As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+    Delegate Function showDialogCallBack() As DialogResult
+    ''' <summary>
+    ''' Sets a property of this form or of a form or control it shows on the form's thread; the
+    ''' validation and send workers touch the screen through it and through Invoke for dialogs.
+    ''' </summary>
+    Private Sub setOnFormThread(ByVal target As Object, ByVal propertyName As String, ByVal value As Object)
+        If Me.InvokeRequired Then
+            Me.Invoke(New setOnFormThreadCallBack(AddressOf setOnFormThread), New Object() {target, propertyName, value})
+        Else
+            CallByName(target, propertyName, CallType.Let, value)
         End If
     End Sub
 
@@ -284,13 +320,13 @@ Public Class frmDSPupgrade
             m_dspImage.Add(255)
         Next
 
-        Me.Cursor = Cursors.WaitCursor
+        setOnFormThread(Me, "Cursor", Cursors.WaitCursor)
         enableControls(picLoadDspImageFile, False)
 
         ' validate the file and load it into the m_dspImageFile - check to make sure it conforms to the MHX format
         FileOpen(dspImageFileNo, codeFileName, OpenMode.Input, OpenAccess.Read, OpenShare.LockWrite)
 
-        txtDspCodeUpload.Text = "Validating file ..."
+        setOnFormThread(txtDspCodeUpload, "Text", "Validating file ...")
 
         ' Now read each line from the file
 
@@ -306,24 +342,24 @@ Public Class frmDSPupgrade
             If Not Strings.Left(dataRecord, 1) = ":" Then
                 ' if not a valid MHX type record then abort the process
 
-                TopMost = False
+                setOnFormThread(Me, "TopMost", False)
                 ' Dropped around the message box so it is not hidden behind this topmost form.
-                MsgBox("line doesn't start with colon [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
-                TopMost = True
+                Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "line doesn't start with colon [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
+                setOnFormThread(Me, "TopMost", True)
                 errorFlag = True
             ElseIf dataRecord.Length < 11 Then
                 ' if not a valid MHX type record then abort the process
 
-                TopMost = False
-                MsgBox("line length too short [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
-                TopMost = True
+                setOnFormThread(Me, "TopMost", False)
+                Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "line length too short [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
+                setOnFormThread(Me, "TopMost", True)
                 errorFlag = True
             ElseIf dataRecord.Length Mod 2 <> 1 Then
                 ' if not a valid MHX type record then abort the process
 
-                TopMost = False
-                MsgBox("line length wrong (even) [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
-                TopMost = True
+                setOnFormThread(Me, "TopMost", False)
+                Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "line length wrong (even) [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
+                setOnFormThread(Me, "TopMost", True)
                 errorFlag = True
             End If
 
@@ -335,9 +371,9 @@ Public Class frmDSPupgrade
                     ' lowercase hex digits are rejected.
                     If (char2int(dataRecord.Substring(i, 1)) = -1) Then
                         ' bad character - abort
-                        TopMost = False
-                        MsgBox("bad character(s) [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
-                        TopMost = True
+                        setOnFormThread(Me, "TopMost", False)
+                        Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "bad character(s) [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
+                        setOnFormThread(Me, "TopMost", True)
                         errorFlag = True
                         Exit For
                     End If
@@ -356,9 +392,9 @@ Public Class frmDSPupgrade
 
                 If (checksum Mod 256) <> 0 Then
                     ' checksum incorrect - abort
-                    TopMost = False
-                    MsgBox("line checksum error [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
-                    TopMost = True
+                    setOnFormThread(Me, "TopMost", False)
+                    Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "line checksum error [line number " & Convert.ToString(j) & "] :" & getStrBytes(dataRecord), MsgBoxStyle.OkOnly, "Validation Error")
+                    setOnFormThread(Me, "TopMost", True)
                     errorFlag = True
                 End If
             End If
@@ -370,10 +406,10 @@ Public Class frmDSPupgrade
                 ' the whole file.
                 If (dataRecordType <> 0) And (dataRecordType <> 1) And (dataRecordType <> 4) Then
                     ' unknown data type - abort
-                    TopMost = False
+                    setOnFormThread(Me, "TopMost", False)
                     ' This shows the bytes of the decimal text, so type 5 appears as "(Hex) 35 ".
-                    MsgBox("bad datatype [line number " & Convert.ToString(j) & "] :" & getStrBytes(CStr(dataRecordType)), MsgBoxStyle.OkOnly, "Validation Error")
-                    TopMost = True
+                    Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "bad datatype [line number " & Convert.ToString(j) & "] :" & getStrBytes(CStr(dataRecordType)), MsgBoxStyle.OkOnly, "Validation Error")
+                    setOnFormThread(Me, "TopMost", True)
                     errorFlag = True
                 End If
             End If
@@ -399,9 +435,14 @@ Public Class frmDSPupgrade
                         dataByte = 16 * char2int(Mid(dataRecord, 2 * i + 10, 1)) + _
                                    char2int(Mid(dataRecord, 2 * i + 11, 1))
                         ' A segment outside 9000h-900Fh, or data running past address 0FFFFFh,
-                        ' indexes outside the list, and the ArrayList setter throws. When records
-                        ' overlap, the later line wins.
-                        m_dspImage.Item(65536 * extSegAddress + addressRecord + i) = dataByte
+                        ' indexes outside the list, and the ArrayList setter throws once the file
+                        ' is closed. When records overlap, the later line wins.
+                        Try
+                            m_dspImage.Item(65536 * extSegAddress + addressRecord + i) = dataByte
+                        Catch
+                            FileClose(dspImageFileNo)
+                            Throw
+                        End Try
                     Next
                 ElseIf dataRecordType = 1 Then
                     ' exit the load file subroutine
@@ -413,9 +454,9 @@ Public Class frmDSPupgrade
 
                 FileClose(dspImageFileNo)
                 m_dspImageFileLoaded = False
-                picSendDspImage.Enabled = True
-                txtDspCodeUpload.Text = "File validation...FAILED"
-                Me.Cursor = Cursors.Default
+                setOnFormThread(picSendDspImage, "Enabled", True)
+                setOnFormThread(txtDspCodeUpload, "Text", "File validation...FAILED")
+                setOnFormThread(Me, "Cursor", Cursors.Default)
 
                 enableControls(picLoadDspImageFile, True)
                 Exit Sub
@@ -426,6 +467,8 @@ Public Class frmDSPupgrade
                 ' Cancellation is checked once per record, after that record has been stored.
                 m_cancelThreadSelected = True
 
+                FileClose(dspImageFileNo)
+                setOnFormThread(Me, "Cursor", Cursors.Default)
                 enableControls(picLoadDspImageFile, True)
                 Exit Sub
             End If
@@ -439,16 +482,16 @@ Public Class frmDSPupgrade
         ' read.
         FileClose(dspImageFileNo)
         m_dspImageFileLoaded = True
-        picSendDspImage.Enabled = True
-        txtDspCodeUpload.Text = "File validation...PASSED"
+        setOnFormThread(picSendDspImage, "Enabled", True)
+        setOnFormThread(txtDspCodeUpload, "Text", "File validation...PASSED")
 
         ' Runs after every record has been stored, so the checksum covers the final image.
         insertImageChecksum()
 
-        txtFileName.Text = System.IO.Path.GetFileName(codeFileName)
+        setOnFormThread(txtFileName, "Text", System.IO.Path.GetFileName(codeFileName))
 
         enableControls(picLoadDspImageFile, True)
-        Me.Cursor = Cursors.Default
+        setOnFormThread(Me, "Cursor", Cursors.Default)
     End Sub
 
     Private Sub insertImageChecksum()
@@ -490,7 +533,7 @@ Public Class frmDSPupgrade
         Dim applicationCode As New System.Collections.ArrayList
 
         Try
-            Me.Cursor = Cursors.WaitCursor
+            setOnFormThread(Me, "Cursor", Cursors.WaitCursor)
 
 
             ' The trace file holds the raw 1,048,576 image bytes, one FilePut per byte, not hex
@@ -504,16 +547,16 @@ Public Class frmDSPupgrade
                 Next
 
                 FileClose(dspImageFileNo)
-                Me.Cursor = Cursors.Default
+                setOnFormThread(Me, "Cursor", Cursors.Default)
             End If
         Catch ex As Exception
-            Me.Cursor = Cursors.Default
-            TopMost = False
-            MsgBox("Unable to open file", MsgBoxStyle.Critical, "File Error")
-            TopMost = True
+            setOnFormThread(Me, "Cursor", Cursors.Default)
+            setOnFormThread(Me, "TopMost", False)
+            Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "Unable to open file", MsgBoxStyle.Critical, "File Error")
+            setOnFormThread(Me, "TopMost", True)
         End Try
 
-        Me.Cursor = Cursors.WaitCursor
+        setOnFormThread(Me, "Cursor", Cursors.WaitCursor)
         ' Block numbers run 0 to 31. The loop ends after block 31 is accepted, or through Exit Do
         ' when the user cancels the retry dialog.
         Do While (cameraBlockNo < DSP_IMAGE_MAX_NO_OF_BLOCKS)
@@ -521,7 +564,7 @@ Public Class frmDSPupgrade
             ' cameraBlockNo = 0 to 31
             ' cameraRetryCount indicates if we've had a retry - we allow a total of 3 retries
 
-            txtDspCodeUpload.Text = "Status: Sending block " & cameraBlockNo + 1 & " of " & DSP_IMAGE_MAX_NO_OF_BLOCKS & " [retries " & cameraRetryCount & "]"
+            setOnFormThread(txtDspCodeUpload, "Text", "Status: Sending block " & cameraBlockNo + 1 & " of " & DSP_IMAGE_MAX_NO_OF_BLOCKS & " [retries " & cameraRetryCount & "]")
 
             ' clear the commenntary command build-up array
             applicationCode.Clear()
@@ -564,12 +607,12 @@ Public Class frmDSPupgrade
 
                 Notify.TicCmdObj.sendBlockToDsp(applicationCode, normalCamRxBuffer)
             Catch ex As Exception
-                Me.Cursor = Cursors.Default
-                TopMost = False
-                MsgBox("No response from camera", MsgBoxStyle.Critical, "Camera Communication Error")
-                TopMost = True
+                setOnFormThread(Me, "Cursor", Cursors.Default)
+                setOnFormThread(Me, "TopMost", False)
+                Me.Invoke(New msgBoxCallBack(AddressOf MsgBox), "No response from camera", MsgBoxStyle.Critical, "Camera Communication Error")
+                setOnFormThread(Me, "TopMost", True)
                 'update the display and buttons
-                txtDspCodeUpload.Text = "*** DSP Code Upload FAILED ***"
+                setOnFormThread(txtDspCodeUpload, "Text", "*** DSP Code Upload FAILED ***")
                 enableControls(picSendDspImage, True)
 
                 Exit Sub
@@ -590,11 +633,11 @@ Public Class frmDSPupgrade
                     dspBlockBurnForm.blockNumber = cameraBlockNo + 1
                     ' Reached on the fourth 21 in a row for one block: counts 0, 1 and 2 each
                     ' allow an automatic resend first.
-                    WindowState = FormWindowState.Minimized
-                    dspBlockBurnForm.TopMost = True
-                    dspBlockBurnForm.ShowDialog()
+                    setOnFormThread(Me, "WindowState", FormWindowState.Minimized)
+                    setOnFormThread(dspBlockBurnForm, "TopMost", True)
+                    Me.Invoke(New showDialogCallBack(AddressOf dspBlockBurnForm.ShowDialog))
 
-                    WindowState = FormWindowState.Normal
+                    setOnFormThread(Me, "WindowState", FormWindowState.Normal)
                     ' 1 resends the same block, 2 restarts from block 0, and any other value
                     ' abandons the upload, which is then reported as failed.
                     If (dspBlockBurnForm.userButtonSelect = 1) Then
@@ -637,16 +680,16 @@ Public Class frmDSPupgrade
         Loop
 
         ' updates the display on command successful or error - this is only reached if all packets sent
-        Me.Cursor = Cursors.Default
+        setOnFormThread(Me, "Cursor", Cursors.Default)
         ' The result comes from the last reply byte: 21 here means the loop was left through the
         ' dialog's cancel.
         If (normalCamRxBuffer.Item(normalCamRxBuffer.Count - 1) <> 21) Then
-            txtDspCodeUpload.Text = "*** DSP Code Upload COMPLETED ***"
-            TopMost = False
-            MessageBox.Show("*** DSP Code Upload COMPLETED ***" & vbCrLf & vbCrLf & "Please follow instructions on camera display", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-            TopMost = True
+            setOnFormThread(txtDspCodeUpload, "Text", "*** DSP Code Upload COMPLETED ***")
+            setOnFormThread(Me, "TopMost", False)
+            Me.Invoke(New messageBoxCallBack(AddressOf MessageBox.Show), "*** DSP Code Upload COMPLETED ***" & vbCrLf & vbCrLf & "Please follow instructions on camera display", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            setOnFormThread(Me, "TopMost", True)
         Else
-            txtDspCodeUpload.Text = "*** DSP Code Upload FAILED ***"
+            setOnFormThread(txtDspCodeUpload, "Text", "*** DSP Code Upload FAILED ***")
         End If
 
         enableControls(picSendDspImage, True)

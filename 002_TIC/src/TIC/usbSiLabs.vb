@@ -53,7 +53,7 @@ Public Class UsbSiLabs
 
     'eeprom interface functions
     Private Declare Function CP210x_Open Lib "CP210xManufacturing.dll" (ByVal numDevices As Integer, ByRef deviceHandle As Integer) As Integer
-    Private Declare Function CP210x_Close Lib "CP210xManufacturing.dll" (ByRef deviceHandle As Integer) As Integer
+    Private Declare Function CP210x_Close Lib "CP210xManufacturing.dll" (ByVal deviceHandle As Integer) As Integer
     Private Declare Function CP210x_SetVid Lib "CP210xManufacturing.dll" (ByVal deviceHandle As Integer, ByVal vid As UInt16) As Integer
     Private Declare Function CP210x_SetPid Lib "CP210xManufacturing.dll" (ByVal deviceHandle As Integer, ByVal pid As UInt16) As Integer
     Private Declare Function CP210x_Reset Lib "CP210xManufacturing.dll" (ByVal deviceHandle As Integer) As Integer
@@ -122,9 +122,7 @@ Public Class UsbSiLabs
         status = CP210x_GetDeviceVid(deviceHandle, vidbuf)
         If status <> STATUS_OK Then Throw New SiLabsException(CType(status, SiLabsException.Reason))
 
-        ' The added 0 pads a three-digit value to four digits. For example &HABC gives 0x0ABC, but
-        ' &H1234 gives 0x01234.
-        eepromGetVendorID = "0x" & "0" & vidbuf.ToString("x").ToUpper
+        eepromGetVendorID = "0x" & vidbuf.ToString("x4").ToUpper
 
     End Function
 
@@ -135,7 +133,7 @@ Public Class UsbSiLabs
         status = CP210x_GetDevicePid(deviceHandle, pidbuf)
         If status <> STATUS_OK Then Throw New SiLabsException(CType(status, SiLabsException.Reason))
 
-        eepromGetProductID = "0x" & "0" & pidbuf.ToString("x").ToUpper
+        eepromGetProductID = "0x" & pidbuf.ToString("x4").ToUpper
 
     End Function
 
@@ -236,8 +234,8 @@ Public Class UsbSiLabs
 
         'get array size of bytes waiting to be read
         Dim bufferLength As Long = Me.getReadQueueLength()
-        ' A queue length of n gives indexes 0 to n-1. buffer(0) must exist to be passed to
-        ' SI_Read, so reads should only happen when the queue holds at least one byte.
+        ' A queue length of n gives indexes 0 to n-1; an empty queue gives no data.
+        If bufferLength = 0 Then Return
         ReDim buffer(bufferLength - 1)
 
         'read all available bytes from the comms port
@@ -267,9 +265,9 @@ Public Class UsbSiLabs
             dataStore.Add(buffer(byteCounter))
         Next
 
-        For byteCounter = 0 To dataStore.Count - 1
+        For byteCounter = 0 To UBound(buffer)
             readCount += 1
-            buffer(byteCounter) = CByte(dataStore.Item(byteCounter))
+            buffer(byteCounter) = CByte(dataStore.Item(dataStore.Count - bufferLength + byteCounter))
         Next
 
     End Sub
