@@ -209,7 +209,18 @@ Public Class FirstSetupTests
             onDialog("MessageBoxForm", "No")
             click(setup, "btnMode0Test")
             Assert.Equal("PASS", mark(setup, "btnMode0Result"))
+
+            ' The camera stops answering before the biases are written: the window says so, still
+            ' closes, and the step fails.
+            onDialog(Function(f) TypeOf f Is RALLEREX.frmProductionSetHistogramTest, Sub(f)
+                                                                                        GuiFactory.getInstance().getNotifier().USBConnectionObj.close()
+                                                                                        onDialog("MessageBoxForm", "OK")
+                                                                                        click(f, "btnCalibVoltsWrite")
+                                                                                    End Sub)
+            click(setup, "btnMode0SensorSetup")
+            Assert.Equal("FAIL", mark(setup, "btnMode0SensorSetupResult"))
         Finally
+            GuiFactory.getInstance().getNotifier().connect(False)
             setup.Close()
         End Try
     End Sub

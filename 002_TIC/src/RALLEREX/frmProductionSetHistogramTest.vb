@@ -357,11 +357,14 @@ Public Class frmProductionSetHistogramTest
         Catch ex As SiLabsException
             Cursor.Current = Cursors.Default
             MsgBox("Error saving to Camera.", MsgBoxStyle.Exclamation, "Error")
-            ' After a failed write, the histogram is removed and the form closes with TestResult
-            ' False.
+            ' After a failed write, the histogram is removed where the camera still answers, and
+            ' the form closes with TestResult False.
             test = False
             Cursor.Current = Cursors.WaitCursor
-            histogram(False)
+            Try
+                histogram(False)
+            Catch histogramEx As SiLabsException
+            End Try
             Cursor.Current = Cursors.Default
 
             Me.Close()

@@ -12,6 +12,7 @@ Namespace TIC
         End Sub
 
         Private Declare Function ExtractIconEx Lib "shell32.dll" Alias "ExtractIconExA" (ByVal lpszFile As String, ByVal nIconIndex As Integer, ByRef phiconLarge As IntPtr, ByRef phiconSmall As IntPtr, ByVal nIcons As Integer) As Integer
+        Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
         Private m_btnPressed As String
         Private Sub btnYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYes.Click
@@ -40,8 +41,10 @@ Namespace TIC
             ' Cleared on each load, so btnPressed stays empty unless Yes or No is clicked.
             m_btnPressed = ""
             Dim strDllDir As String = "%SystemRoot%\system32\user32.dll"
-            ExtractIconEx(strDllDir, 1, tLarge, tSmall, 1)
+            ExtractIconEx(Environment.ExpandEnvironmentVariables(strDllDir), 1, tLarge, tSmall, 1)
             Me.picMsgIcon.Image = System.Drawing.Icon.FromHandle(tLarge).ToBitmap
+            DestroyIcon(tLarge)
+            DestroyIcon(tSmall)
         End Sub
 
 

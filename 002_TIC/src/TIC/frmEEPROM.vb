@@ -28,9 +28,9 @@ Public Class frmEEPROM
 
     Private Sub btnEEPROMProgram_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEEPROMProgram.Click
         Try
-            ' Wait is False, so Shell returns at once. The form can therefore close and reconnect
-            ' while the tool is still running.
-            Shell("CP210xSetIDs.exe", AppWinStyle.NormalFocus, False)
+            ' Shell waits for the tool to finish, so the form cannot close and reconnect while the
+            ' tool still holds the device.
+            Shell("CP210xSetIDs.exe", AppWinStyle.NormalFocus, True)
         Catch ex1 As System.IO.FileNotFoundException
             MsgBox("EEPROM Programmer", MsgBoxStyle.Exclamation, "File not Found")
         End Try                     'LAUNCH CP2103 EEPROM PROGRAMMER

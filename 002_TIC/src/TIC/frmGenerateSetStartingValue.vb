@@ -38,13 +38,16 @@ Public Class frmGenerateSetStartingValue
 
     Private Sub readCalibrationSettings()
         Dim localParms As New ModeParameters
+        Dim openingParms As New ModeParameters
         grpCalVolts.Text = "Mode " & localParms.CurrentMode.ToString & " Specific Settings"
-        ' The group title is built before the switch, so it shows the mode in use when the dialog
-        ' opened, while the spinners get the mode 0 fields read after the switch.
+        ' localParms is not refreshed yet, so the title names mode 0, whose fields the spinners get
+        ' after the switch; the camera then goes back to the mode it was in.
+        openingParms.refresh()
         Notify.TicCmdObj.setCameraMode(0)
         localParms.refresh()
         numVfid.Counts = localParms.Vfid_mode0
         numVSkimming.Counts = localParms.Vskimming_mode0
+        Notify.TicCmdObj.setCameraMode(openingParms.CurrentMode)
     End Sub
 
     Private Sub readTemperatureSettings()
@@ -112,10 +115,11 @@ Public Class frmGenerateSetStartingValue
     Public Function LoadSetStartingValuesCSV() As ArrayList
  
         Dim startingValues As New ArrayList
+        Dim fileReader As System.IO.StreamReader = Nothing
         Try
             ' This path must match the one used when writing the file.
             Dim Fname As String = WorkingDir & "\setStartingValue.ini"
-            Dim fileReader As New System.IO.StreamReader(Fname)
+            fileReader = New System.IO.StreamReader(Fname)
 
             While fileReader.Peek <> -1
                 Dim myArray As Array = Split(fileReader.ReadLine, ",")
@@ -137,6 +141,7 @@ Public Class frmGenerateSetStartingValue
             fileReader.Close()
             TicMessage.PopupMsgBox("Settings Readback.", 1000)
         Catch ex As Exception
+            If fileReader IsNot Nothing Then fileReader.Close()
             startingValues.Clear()
             MsgBox(ex.Message, MsgBoxStyle.Critical, "File Not Found")
 

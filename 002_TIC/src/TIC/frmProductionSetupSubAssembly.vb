@@ -249,7 +249,7 @@ Public Class frmProductionSetupSubAssembly
             ' The save is reached only when the bias write and both switch-offs raised no
             ' SiLabsException.
             Notify.TicCmdObj.saveCurrentSettings()
-            Cursor.Current = Cursors.WaitCursor
+            Cursor.Current = Cursors.Default
         Catch ex As SiLabsException
             Cursor.Current = Cursors.Default
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error")
@@ -327,8 +327,8 @@ Public Class frmProductionSetupSubAssembly
                     If Config.model = "P7040" Then
                         DSGui.P7040CameraAuthorisation = True
                         DS.P7040CameraAuthorisation = True
-                        Notify.TicCmdObj.setDisplaySettings(False, DS.compile)
-                        Notify.TicCmdObj.setDisplaySettings(True, DSGui.compile)
+                        Notify.TicCmdObj.setDisplaySettings(False, DSGui.compile)
+                        Notify.TicCmdObj.setDisplaySettings(True, DS.compile)
                     End If
 
                 Catch ex As Exception
@@ -403,7 +403,7 @@ Public Class frmProductionSetupSubAssembly
 
             USBFlag = Eeprom.isUSBState
 
-            If (USBFlag = True) And (Config.model = "P7225") Or (Config.model = "P7250") Then 'sc camera
+            If (USBFlag = True) And ((Config.model = "P7225") Or (Config.model = "P7250")) Then 'sc camera
                 modeProduction.refresh()
                 If modeProduction.Vfid_mode0 <> 16383 Then
                     sensitivityError = New frmSCfidSettingError
