@@ -221,21 +221,21 @@ Public Class frmDSPupgrade
 
         ' take the picture box icons from the system shell icons
 
-        ExtractIconEx("%SystemRoot%\system32\shell32.dll", 126, phIconLarge, phIconSmall, 1)
+        ExtractIconEx(Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\shell32.dll"), 126, phIconLarge, phIconSmall, 1)
         ' Each call fetches one icon: the buttons use the large handle and the arrow uses the
         ' small one.
         picLoadDspImageFile.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
         DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
-        ExtractIconEx("%SystemRoot%\system32\shell32.dll", 123, phIconLarge, phIconSmall, 1)
+        ExtractIconEx(Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\shell32.dll"), 123, phIconLarge, phIconSmall, 1)
         PicDownArrow.Image = System.Drawing.Icon.FromHandle(phIconSmall).ToBitmap
         DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
-        ExtractIconEx("%SystemRoot%\system32\shell32.dll", 12, phIconLarge, phIconSmall, 1)
+        ExtractIconEx(Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\shell32.dll"), 12, phIconLarge, phIconSmall, 1)
         picSendDspImage.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
         DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
-        ExtractIconEx("%SystemRoot%\system32\shell32.dll", 131, phIconLarge, phIconSmall, 1)
+        ExtractIconEx(Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\shell32.dll"), 131, phIconLarge, phIconSmall, 1)
         PicCancel.Image = System.Drawing.Icon.FromHandle(phIconLarge).ToBitmap
         DestroyIcon(phIconLarge) : DestroyIcon(phIconSmall)
 
