@@ -9,6 +9,10 @@ Imports TIC
 Public Class MainWindowTests
 
     Private Shared Function mainWindow() As gui
+        ' As under Application.Run, the downloads' progress and completion come back on this thread.
+        If Not TypeOf Threading.SynchronizationContext.Current Is WindowsFormsSynchronizationContext Then
+            Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        End If
         GuiFactory.getInstance().Show()
         Application.DoEvents()
         Return GuiFactory.getInstance()
@@ -209,12 +213,31 @@ Public Class MainWindowTests
         zoom.Close()
     End Sub
 
+    ''' <summary>
+    ''' Names the bar or the Cancel link each time the download shows or hides it off the window's
+    ''' thread.
+    ''' </summary>
+    Private Shared Function shownOffThread(ByVal download As Action) As List(Of String)
+        Dim offThread As New List(Of String)
+        Dim watch As EventHandler = Sub(sender, e) If CType(sender, Control).InvokeRequired Then offThread.Add(CType(sender, Control).Name)
+        Dim bar As Control = mainWindow().getProgressBar()
+        Dim link As Control = mainWindow().getCancelLink()
+        AddHandler bar.VisibleChanged, watch
+        AddHandler link.VisibleChanged, watch
+        download()
+        RemoveHandler bar.VisibleChanged, watch
+        RemoveHandler link.VisibleChanged, watch
+        Return offThread
+    End Function
+
     <Fact>
     Public Sub CurrentPictureDownloadsFromTheCamera()
         clearPanel()
         cameraHolds(1)
-        clickMenu("Get current image")
-        waitFor(Function() thumbnails().Count = 1 AndAlso Not mainWindow().getProgressBar().Visible)
+        Assert.Empty(shownOffThread(Sub()
+                                        clickMenu("Get current image")
+                                        waitFor(Function() thumbnails().Count = 1 AndAlso Not mainWindow().getProgressBar().Visible)
+                                    End Sub))
         Dim pic As ImageThumbnail = thumbnails()(0)
         Assert.Equal("Camera Location 1", pic.getImage().Name)
         Assert.True(pic.getImage().Header.DateYears >= 2000)
@@ -222,13 +245,16 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' Asks for pictures 1 to last from the camera, answering the range dialog.
+    ''' Asks for pictures 1 to last from the camera, answering the range dialog; the list returned
+    ''' gets True if that dialog is not the window's thread's.
     ''' </summary>
-    Private Shared Sub getImages(ByVal last As Integer)
+    Private Shared Function getImages(ByVal last As Integer) As List(Of Boolean)
+        Dim dialogOffThread As New List(Of Boolean)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In New ArrayList(Application.OpenForms)
                                        If TypeOf f Is RALLEREX.frmImageDownloadRange AndAlso f.Visible Then
+                                           dialogOffThread.Add(f.InvokeRequired)
                                            f.Invoke(New Action(Sub()
                                                                    CType(f.Controls.Find("radSelectRange", True)(0), RadioButton).Checked = True
                                                                    f.Controls.Find("numImageSelectionStart", True)(0).Text = "1"
@@ -241,20 +267,26 @@ Public Class MainWindowTests
                                End Sub
         timer.Start()
         clickMenu("Get images...")
-    End Sub
+        Return dialogOffThread
+    End Function
 
     <Fact>
     Public Sub RangeChosenInTheDialogDownloadsEachPicture()
         clearPanel()
         cameraHolds(2)
-        getImages(2)
-        waitFor(Function() thumbnails().Count = 2 AndAlso Not mainWindow().getCancelLink().Visible)
+        Dim dialogOffThread As List(Of Boolean) = Nothing
+        Assert.Empty(shownOffThread(Sub()
+                                        dialogOffThread = getImages(2)
+                                        waitFor(Function() thumbnails().Count = 2 AndAlso Not mainWindow().getCancelLink().Visible)
+                                    End Sub))
+        Assert.Equal({False}, dialogOffThread)
         Assert.Equal({"Camera Location 1", "Camera Location 2"}, thumbnails().ConvertAll(Function(p) p.getImage().Name))
     End Sub
 
     ''' <summary>
-    ''' The download's thread shows the bar and the link; they still belong to the window's thread,
-    ''' which paints them and takes the click, posted to the link's window as the mouse's is.
+    ''' The download shows the bar and the link through the window's thread, which paints them and
+    ''' takes the click, posted to the link's window as the mouse's is; the download then says it
+    ''' was cancelled.
     ''' </summary>
     <Fact>
     Public Sub CancelClickedDuringARangeDownloadStopsIt()
@@ -266,12 +298,18 @@ Public Class MainWindowTests
         Dim link As LinkLabel = mainWindow().getCancelLink()
         Assert.True(link.Visible And mainWindow().getProgressBar().Visible)
         Assert.False(link.InvokeRequired Or mainWindow().getProgressBar().InvokeRequired)
+        Dim said As New List(Of String)
+        FirstSetupTests.onDialog(Function(f) f.GetType().Name = "MessageBoxForm", Sub(f)
+                                                                                     said.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                                                                     f.Close()
+                                                                                 End Sub)
         Dim msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
         Dim post As Reflection.MethodInfo = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
         For Each button As Integer In {&H201, &H202}
             post.Invoke(Nothing, {link.Handle, [Enum].ToObject(msg, button), New IntPtr(1), New IntPtr(5 << 16 Or 5)})
         Next
         waitFor(Function() Not link.Visible)
+        waitFor(Function() said.Contains("Cancelled"))
         Assert.InRange(thumbnails().Count, 1, 15)
         ' A full camera takes no more pictures, which other tests capture.
         While Notify.TicCmdObj.getnumPics() > held

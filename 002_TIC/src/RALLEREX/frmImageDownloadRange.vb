@@ -179,7 +179,7 @@ Public Class frmImageDownloadRange
         ' This checks if the lower selected image becomes larger than the upper one.  If true, they will both be reset to default values
         If (Convert.ToDecimal(Me.numImageSelectionStart.Text) > Convert.ToDecimal(Me.numImageSelectionEnd.Text)) Then
             Me.numImageSelectionStart.Text = "1"
-            Me.numImageSelectionEnd.Text = "100"
+            Me.numImageSelectionEnd.Text = Convert.ToString(m_maxImages)
             selectionCorrected = True
         End If
 

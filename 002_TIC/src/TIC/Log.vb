@@ -42,7 +42,7 @@ Public Class Log
     End Sub
 
     Public Shared Sub createLog()
-        If Not System.IO.File.Exists(LOG_FILE) Then
+        If Not System.IO.File.Exists(gui.WorkingDir + "\" + LOG_FILE) Then
             Dim wTmp As System.IO.StreamWriter = System.IO.File.CreateText(gui.WorkingDir + "\" + LOG_FILE)
             wTmp.Close()
         End If

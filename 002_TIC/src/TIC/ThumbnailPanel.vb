@@ -107,9 +107,9 @@ Public Class ThumbnailPanel
 
         GuiFactory.getInstance().EnableCameraFeatures(False, True)
 
-        GuiFactory.getInstance().getCancelLink().Visible = False
+        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf GuiFactory.getInstance().getCancelLink().Hide))
         GuiFactory.getInstance().setCursor(Cursors.WaitCursor)
-        GuiFactory.getInstance().getProgressBar().Visible = True
+        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf GuiFactory.getInstance().getProgressBar().Show))
 
         ' Cleared first so a failed download leaves no earlier image for the completion handler to
         ' add.
@@ -130,7 +130,7 @@ Public Class ThumbnailPanel
 
         GuiFactory.getInstance().EnableCameraFeatures(False, True)
 
-        GuiFactory.getInstance().getCancelLink().Visible = True
+        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf GuiFactory.getInstance().getCancelLink().Show))
         GuiFactory.getInstance().setCursor(Cursors.WaitCursor)
 
         numPics = Notify.TicCmdObj.getnumPics
@@ -139,11 +139,12 @@ Public Class ThumbnailPanel
 
         ' show the dialog so that code execution doesn't continue until dialog closes...
         downloadImageRange.setCurrentImage = GuiFactory.getInstance().ImgNum.Value
-        downloadImageRange.ShowDialog()
+        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf downloadImageRange.ShowDialog))
 
         ' get values from dialog before it closes so we can use them...
         firstPic = CInt(downloadImageRange.getImageDownloadStart)
         lastPic = CInt(downloadImageRange.getImageDownloadEnd)
+        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf downloadImageRange.Dispose))
         ' For example, firstPic 5 and lastPic 9 gives 5 images.
         numPics = lastPic - firstPic + 1
 
@@ -174,7 +175,7 @@ Public Class ThumbnailPanel
                         ' onMultiProgressChanged converts it back to a position in the range.
                         multiImageWorker.ReportProgress(i)
                         Notify.TicCmdObj.isDSPReady()
-                        GuiFactory.getInstance().getProgressBar().Visible = True
+                        GuiFactory.getInstance().Invoke(New MethodInvoker(AddressOf GuiFactory.getInstance().getProgressBar().Show))
                         image = New ImageThumbnail(Notify.TicCmdObj.getPicture(i), False)
                         Me.add(image)
                         multiImageWorker.ReportProgress(i)
@@ -217,6 +218,7 @@ Public Class ThumbnailPanel
 
     Private Sub onMultiDoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles multiImageWorker.DoWork
         fullDownload()
+        e.Cancel = multiImageWorker.CancellationPending
     End Sub
 
     Private Sub onSingleRunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles singleImageWorker.RunWorkerCompleted

@@ -67,8 +67,9 @@ Public Class TicImage
         ' After this call m_image is disposed, so the image accessors must not be used on this
         ' object again.
         Me.m_image.Dispose()
-        m_pictureData.Remove(m_pictureData)
-        m_rawHeader.Remove(m_rawHeader)
+        m_pictureData.Clear()
+        m_rawHeader.Clear()
+        m_temperatureData.Clear()
     End Sub
 
     'Settor and Gettor for image file name.
@@ -403,6 +404,7 @@ Public Class TicImage
             PixelFormatVal = PixelFormat.Format24bppRgb    'Heat marker 24-bit image
         End If
 
+        img.Dispose()
         img = New Bitmap(size.Width, size.Height, PixelFormatVal)
 
         'Change the original x-greyscale LUT to full Power colour palette
@@ -538,6 +540,7 @@ Public Class TicImage
 
             ' 76,800 pixels x 3 bytes = 230,400 bytes, which exactly fills a 320x240 24-bit
             ' buffer.
+            If m_heatmarkerImage IsNot Nothing Then m_heatmarkerImage.Dispose()
             m_heatMarkerImage = createImage(hminputPayload, New Size(320, 240), True)
         Else
             '29 09 2009, moved this block of code in here to avoid heatmarker artifacts!
@@ -584,6 +587,7 @@ Public Class TicImage
         ' file looks in a viewer, not the data read back by initialiseFileData.
         Dim img As Image = CreateImage(combinedHeader, New Size(240, 641))
         img.Save(filePath, ImageFormat.Bmp)
+        img.Dispose()
     End Sub
 
     'Allow user to open a bmp image in file
@@ -633,7 +637,8 @@ Public Class TicImage
         g.DrawRectangle(p, 0, 0, 360, 320)
 
         ' Draw the screen image 
-        g.DrawImage(Me.ImageforDisplay, 20, 15)
+        Dim displayImage As Image = Me.ImageforDisplay
+        g.DrawImage(displayImage, 20, 15)
 
         'Draw the corresponding text
         Dim strFormat As StringFormat = CType(StringFormat.GenericTypographic.Clone(), StringFormat)
@@ -642,9 +647,13 @@ Public Class TicImage
 
         ' The display image ends at y = 255. The caption box runs from y = 260 to 330, so text
         ' below y = 320 is cut off by the canvas.
-        g.DrawString(text, New Font("Arial", 8, GraphicsUnit.Point), Brushes.Black, New RectangleF(20, 260, 180, 70), strFormat)
+        Dim captionFont As New Font("Arial", 8, GraphicsUnit.Point)
+        g.DrawString(text, captionFont, Brushes.Black, New RectangleF(20, 260, 180, 70), strFormat)
 
         g.Dispose()
+        displayImage.Dispose()
+        captionFont.Dispose()
+        p.Dispose()
         Return img
     End Function
 

@@ -77,7 +77,11 @@ Public Class Version
                             Case 1
                                 soft = "Windows 2008 R2 / Windows 7"
                             Case 2
-                                soft = "Windows 7"
+                                soft = "Windows 8"
+                            Case 3
+                                soft = "Windows 8.1"
+                            Case Else
+                                soft = "Unknown"
                         End Select
                     Case Else
                         soft = "Unknown"

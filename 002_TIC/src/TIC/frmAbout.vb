@@ -56,10 +56,11 @@ Public Class frmAbout
         Me.Refresh()
 
         'Make sure the splash screen sits for at least three seconds before it is closed
-        If timer.getElaspedTimeinMilliSec < 3000 Then
+        Dim elapsed As Long = timer.getElaspedTimeinMilliSec
+        If elapsed < 3000 Then
             ' This sleeps on the calling thread. For example, if 1200 ms have passed, it blocks
             ' for 1800 ms more.
-            System.Threading.Thread.Sleep(CInt(3000 - timer.getElaspedTimeinMilliSec))
+            System.Threading.Thread.Sleep(CInt(3000 - elapsed))
         End If
 
         Me.Close()

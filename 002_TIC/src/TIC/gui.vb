@@ -136,7 +136,7 @@ Public Class gui
             splash.mainGuiReady()
         End If
         thumbPanel.Show()
-        ' ThumbnailPanel shows the Cancel link and the bar from its download thread. Their windows
+        ' ThumbnailPanel shows the Cancel link and the bar through this window's Invoke. Their windows
         ' are made here, so they belong to this thread, which paints them and takes the click.
         Dim made() As IntPtr = {lnkCancel.Handle, progressBar.Handle}
     End Sub

@@ -43,6 +43,10 @@ Namespace TIC
 
             'Use SerializableData load command to fill in class
             cameraSettings = DirectCast((SerializableData.load(filename, GetType(CameraSettings))), CameraSettings)
+            ' SerializableData.load gives Nothing for a missing file; there is nothing to read then.
+            If cameraSettings Is Nothing Then
+                Throw New IO.FileNotFoundException("Settings file not found", filename)
+            End If
 
             'Assign fields of CameraSettings to the paramter store
             Call updateDisplaySettings(cameraSettings.displaySettingsXml)
@@ -454,8 +458,11 @@ Namespace TIC
 
             Dim stream As New IO.FileStream(filename, IO.FileMode.Open)
             Dim retObject As Object
-            retObject = load(stream, newType)
-            stream.Close()
+            Try
+                retObject = load(stream, newType)
+            Finally
+                stream.Close()
+            End Try
             Return retObject
         End Function
 
