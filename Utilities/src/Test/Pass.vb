@@ -1,4 +1,3 @@
-Imports Utilities.TicBuild
 Imports System.Drawing
 
 Namespace Test

@@ -1,5 +1,3 @@
-Imports Utilities.TicBuild
-
 Namespace Time
 Public Class PC
 

@@ -1,5 +1,3 @@
-Imports Utilities.TicBuild
-
 Namespace Time
 ''' <summary>
 ''' Plain holder for clock fields; setters take any integer with no range check.
