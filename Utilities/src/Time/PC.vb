@@ -9,7 +9,6 @@ Public Class PC
         Dim currentDate As Date
         currentDate = Date.Now()
         aRTCTime = New Time.Rtc
-        aRTCTime = New Time.Rtc
         aRTCTime.Hours = currentDate.Hour
         aRTCTime.Minutes = currentDate.Minute
         aRTCTime.Seconds = currentDate.Second

@@ -89,8 +89,7 @@ Public Class Rtc
     Public ReadOnly Property getDate() As Date
 
         Get
-            Dim date_time As Date = New Date(m_years, m_months, m_days)
-            Return date_time
+            Return New Date(m_years, m_months, m_days)
         End Get
 
     End Property
