@@ -28,11 +28,11 @@ Public Class Skimming
     Public Function calcCounts(ByVal numVolts As Double) As Integer Implements CountsToVolts.calcCounts
         Dim counts As Double
         If (Config.model = ARGUS4_P7050 Or Config.model = ARGUS4_P7040) Then
-            counts = (CONSTANT_A / CONSTANT_B_P7050) * ((numVolts / 1000) - OFFSET_CONSTANT_P7050)
+            counts = (CONSTANT_A / CONSTANT_B_P7050) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT_P7050)
             counts = Math.Round(counts)
             Return CInt(counts)
         Else
-            counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / 1000) - OFFSET_CONSTANT)
+            counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
             counts = Math.Round(counts)
             Return CInt(counts)
         End If

@@ -12,7 +12,7 @@ Public Class UlisRefPoint
     ''' </summary>
     Public Function calcCounts(ByVal numVolts As Double) As Integer Implements CountsToVolts.calcCounts
         Dim counts As Double
-        counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / 1000) - OFFSET_CONSTANT)
+        counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
         counts = Math.Round(counts)
         Return CInt(counts)
     End Function
