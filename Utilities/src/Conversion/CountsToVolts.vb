@@ -5,6 +5,6 @@ Namespace Conversion
 ''' </summary>
 Public Interface CountsToVolts
     Function calcMilliVolts(ByVal numCounts As Integer) As Integer
-    Function calcCounts(ByVal numVolts As Double) As Integer
+    Function calcCounts(ByVal milliVolts As Double) As Integer
 End Interface
 End Namespace

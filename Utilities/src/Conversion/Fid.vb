@@ -11,9 +11,9 @@ Public Class Fid
     ''' Input is in millivolts; 4 V spans 16383 counts. Example: 2000 mV gives 8191.5, which
     ''' Math.Round sends to even 8192.
     ''' </summary>
-    Public Function calcCounts(ByVal numVolts As Double) As Integer Implements CountsToVolts.calcCounts
+    Public Function calcCounts(ByVal milliVolts As Double) As Integer Implements CountsToVolts.calcCounts
         Dim counts As Double
-        counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
+        counts = (CONSTANT_A / CONSTANT_B) * ((milliVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
         counts = Math.Round(counts)
         Return CInt(counts)
     End Function

@@ -25,14 +25,14 @@ Public Class Skimming
     ''' Input is in millivolts. Example: 3300 mV gives 0 and 5500 mV gives 16383 on Argus 2/3, while
     ''' P7050 maps 2500 to 5000 mV onto 0 to 16383. Values below the offset give negative counts.
     ''' </summary>
-    Public Function calcCounts(ByVal numVolts As Double) As Integer Implements CountsToVolts.calcCounts
+    Public Function calcCounts(ByVal milliVolts As Double) As Integer Implements CountsToVolts.calcCounts
         Dim counts As Double
         If (Config.model = ARGUS4_P7050 Or Config.model = ARGUS4_P7040) Then
-            counts = (CONSTANT_A / CONSTANT_B_P7050) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT_P7050)
+            counts = (CONSTANT_A / CONSTANT_B_P7050) * ((milliVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT_P7050)
             counts = Math.Round(counts)
             Return CInt(counts)
         Else
-            counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
+            counts = (CONSTANT_A / CONSTANT_B) * ((milliVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
             counts = Math.Round(counts)
             Return CInt(counts)
         End If

@@ -10,9 +10,9 @@ Public Class UlisRefPoint
     ''' <summary>
     ''' Input is in millivolts; 3.22 V spans 1024 counts. Example: 1610 mV gives 512 counts.
     ''' </summary>
-    Public Function calcCounts(ByVal numVolts As Double) As Integer Implements CountsToVolts.calcCounts
+    Public Function calcCounts(ByVal milliVolts As Double) As Integer Implements CountsToVolts.calcCounts
         Dim counts As Double
-        counts = (CONSTANT_A / CONSTANT_B) * ((numVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
+        counts = (CONSTANT_A / CONSTANT_B) * ((milliVolts / MILLIVOLTS_FACTOR) - OFFSET_CONSTANT)
         counts = Math.Round(counts)
         Return CInt(counts)
     End Function
