@@ -5,7 +5,7 @@ Public Class Stopwatch
     'class for carrying out various debug functions, ie testing timing and memory usage
 
     Private Shared aTimer As System.Timers.Timer
-    Public Shared Sub qaz()
+    Public Shared Sub startTimer()
 
         ' Hook up the Elapsed event for the timer.
 
