@@ -72,10 +72,7 @@ Public Class Range
     Public Const TEMPORAL_FILTER_MODE_UPPER As Integer = 8
     Public Const TEMPORAL_FILTER_MODE_LOWER As Integer = 1
     Public Const MIN_DYNAMIC_RANGE_UPPER As Integer = 20
-    ''' <summary>
-    ''' This is the lower limit that pairs with MIN_DYNAMIC_RANGE_UPPER, whatever its name says.
-    ''' </summary>
-    Public Const MIN_DYNAMIC_RANGE_UPPER_LOWER As Integer = 1
+    Public Const MIN_DYNAMIC_RANGE_LOWER As Integer = 1
     Public Const EQUALISATION_THRESHOLD_UPPER As Integer = 100
     Public Const EQUALISATION_THRESHOLD_LOWER As Integer = 0
     Public Const HISTOGRAM_RANGE_HIGH_UPPER As Integer = 100
