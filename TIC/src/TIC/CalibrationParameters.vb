@@ -60,7 +60,7 @@ Public Class CalibrationParameters
     Public Overrides Sub refresh()
 
         Dim table As New ArrayList
-        table = getTableData(PAGE_ZER0)
+        table = getTableData(PAGE_ZERO)
         m_dynamic_rate_one = table(12)
         m_dynamic_rate_two = table(13)
         m_dynamic_rate_three = table(14)

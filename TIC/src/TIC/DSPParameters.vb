@@ -438,7 +438,7 @@ Public Class DSPParameters
 
         Dim table As New ArrayList
         table.Clear()
-        table = getTableData(PAGE_ZER0)
+        table = getTableData(PAGE_ZERO)
 
         m_centreArea_indication = table(5)
         m_spotArea_indication = table(6)

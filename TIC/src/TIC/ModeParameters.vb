@@ -210,7 +210,7 @@ Public Class ModeParameters
         Dim table As New ArrayList
         m_currentMode = Notify.TicCmdObj.getBuildStatus.currentMode
         table.Clear()
-        table = getTableData(PAGE_ZER0)
+        table = getTableData(PAGE_ZERO)
 
         ' Bits 0 to 3 of entry 7 map one bit to each mode. The masked result from getBitVal
         ' becomes True when nonzero.

@@ -94,7 +94,7 @@ Public Class Parameters
         BIT_7 = 7
     End Enum
 
-    Protected Const PAGE_ZER0 As Integer = 0
+    Protected Const PAGE_ZERO As Integer = 0
     Protected Const PAGE_ONE As Integer = 1
     Protected Const PAGE_TWO As Integer = 2
     Protected Const PAGE_THREE As Integer = 3
