@@ -177,7 +177,7 @@ Public Class TemperatureParameters
         values_list.Clear()
 
         'Peltier control values
-        values_list = getTableData(0)
+        values_list = getTableData(PAGE_ZERO)
         m_target_temp_first_point = CInt(values_list(2))
         m_target_temp_second_point = CInt(values_list(3))
         m_peltier_on = (getBitVal(CInt(values_list(10)), BIT_NUM.BIT_2))
@@ -186,7 +186,7 @@ Public Class TemperatureParameters
 
         ' The humidity thresholds come from this same table 1 reply, so the list is not cleared
         ' until after they are read.
-        values_list = getTableData(1)
+        values_list = getTableData(PAGE_ONE)
         m_peltier_too_hot_temp = CInt(values_list(1))
         m_heatsink_too_hot_temp = CInt(values_list(2))
 
@@ -197,12 +197,12 @@ Public Class TemperatureParameters
         values_list.Clear()
 
         ' Immersion Key Calibration Temp:
-        values_list = getTableData(2)
+        values_list = getTableData(PAGE_TWO)
         m_calibTemp = CInt(values_list(7))
 
         values_list.Clear()
 
-        values_list = getTableData(6)
+        values_list = getTableData(PAGE_SIX)
         ' The reference value is split across two bytes, entries 7 and 8, and getWord joins them.
         m_ulis_30deg_ref_val = CInt(getWord(CInt(values_list(7)), CInt(values_list(8))))
     End Sub
