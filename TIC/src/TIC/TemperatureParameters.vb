@@ -156,7 +156,6 @@ Public Class TemperatureParameters
     ''' </summary>
     Public Overrides Sub refresh()
         Dim values_list As New ArrayList
-        Dim table_data As New ArrayList
 
         'Get the current temperature
         values_list = Notify.TicCmdObj.getAllTemperatures()
