@@ -203,7 +203,7 @@ Public Class TemperatureParameters
 
         values_list = getTableData(PAGE_SIX)
         ' The reference value is split across two bytes, entries 7 and 8, and getWord joins them.
-        m_ulis_30deg_ref_val = CInt(getWord(CInt(values_list(7)), CInt(values_list(8))))
+        m_ulis_30deg_ref_val = getWord(CInt(values_list(7)), CInt(values_list(8)))
     End Sub
 
     ''' <summary>
