@@ -208,7 +208,6 @@ Public Class TicBuildStatus
     ''' The box is not cleared first, so the caller must prepare it.
     ''' </summary>
     Public Sub populateRichTextBox(ByRef txtBox As System.Windows.Forms.RichTextBox)
-        Dim errorArray As New System.Collections.ArrayList
         ' Exactly one line is written when all three bytes are zero.
         If Me.ErrorByte1 = 0 And Me.ErrorByte2 = 0 And Me.WarningByte = 0 Then
             txtBox.SelectedText = "No Errors or Warnings Reported."
