@@ -110,7 +110,7 @@ Public Class TicImageHeader
         'from the global DisplaySettings class,
         Dim ds As New DisplaySettings
 
-        Dim customerSettings As DisplaySettings = New DisplaySettings
+        Dim factorySettings As DisplaySettings = New DisplaySettings
 
         ' With no camera connected, the date order comes from the PC culture name. Only "en-US"
         ' and "en-CA" select month-first.
@@ -149,8 +149,8 @@ Public Class TicImageHeader
                 m_customer_ambient_present = ds.AmbientSensor
 
                 'get the factory settings
-                customerSettings = Notify.TicCmdObj.getDisplaySettings(False)
-                m_factory_ambient_present = customerSettings.AmbientSensor
+                factorySettings = Notify.TicCmdObj.getDisplaySettings(False)
+                m_factory_ambient_present = factorySettings.AmbientSensor
                 System.Windows.Forms.Cursor.Current = Cursors.Default
 
             Catch ex As SiLabsException
