@@ -199,8 +199,7 @@ Public Class ImageThumbnail
     ''' The menu still opens for an unselected card. The tray notice only warns, for 5000 ms.
     ''' </summary>
     Private Sub MyPopupEventHandler(ByVal sender As Object, ByVal e As EventArgs)
-        Dim expression As Boolean = Me.Selected
-        If Not expression Then
+        If Not Me.Selected Then
             GuiFactory.getInstance.getNotifier.showMessage(LocRM.GetString("TRAYNOTIFY_CURRENT_IMAGE_NOT_SELECTED"), LocRM.GetString("TRAY_NOTIFY_HELPER_MSG1"), 5000)
         End If
     End Sub

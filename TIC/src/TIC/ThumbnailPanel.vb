@@ -353,13 +353,11 @@ Public Class ThumbnailPanel
 
     Public Function createFromFile(ByVal path As String) As Integer
 
-        Dim controlz As Control.ControlCollection = New Control.ControlCollection(Me)
         Dim image As New TicImage(path)
         Dim pic As ImageThumbnail = New ImageThumbnail(image, False)
         Me.add(pic)
         ' Returns the version code rather than a count. The image is added whatever its version.
-        Dim version As Integer = determineVersionCompatibility(image)
-        Return version
+        Return determineVersionCompatibility(image)
 
     End Function
 

@@ -35,7 +35,6 @@ Namespace TIC
 
         Private Sub frmCustomMsgBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
             Dim tSmall As IntPtr
-            Dim lpszFile As String = "%SystemRoot%\system32\user32.dll"
 
             Dim tLarge As IntPtr
             ' Cleared on each load, so btnPressed stays empty unless Yes or No is clicked.
