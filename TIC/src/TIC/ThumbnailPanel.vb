@@ -280,7 +280,7 @@ Public Class ThumbnailPanel
 
     Private Sub onMultiProgressChanged(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles multiImageWorker.ProgressChanged
         ' For example, with firstPic 5, lastPic 9 and progress 7, this shows "3 Of 5".
-        GuiFactory.getInstance().getProgInfoBar().Text = LocRM.getstring("DownloadingPicture") + " " + (e.ProgressPercentage() - CInt(firstPic) + 1).ToString + " " + LocRM.getstring("Of") + " " + (CInt(lastPic) - CInt(firstPic) + 1).ToString
+        GuiFactory.getInstance().getProgInfoBar().Text = LocRM.getstring("DownloadingPicture") + " " + (e.ProgressPercentage() - firstPic + 1).ToString + " " + LocRM.getstring("Of") + " " + (lastPic - firstPic + 1).ToString
         GuiFactory.getInstance().getProgInfoBar().Refresh()
     End Sub
 

@@ -438,7 +438,7 @@ Public Class TicImage
         Next
 
         img.UnlockBits(bitMapImg)      'Release the image if not needed for system efficiency purpose
-        Return CType(img, Image)
+        Return img
     End Function
 
     'Reassign colour information to the original 8-bit greyscale image using the applied palette entry
@@ -528,9 +528,9 @@ Public Class TicImage
 
                 'shift each colour index left by two before dumping it into the payload for the new image!
                 'note that these are all .NET bytes and not delphi Integers
-                redIndex = CByte(redIndex << 2)
-                greenIndex = CByte(greenIndex << 2)
-                blueIndex = CByte(blueIndex << 2)
+                redIndex = redIndex << 2
+                greenIndex = greenIndex << 2
+                blueIndex = blueIndex << 2
 
                 hminputPayload.Add(redIndex)
                 hminputPayload.Add(greenIndex)
