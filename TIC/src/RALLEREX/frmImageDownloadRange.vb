@@ -121,8 +121,8 @@ Public Class frmImageDownloadRange
         Dim KeyAscii As Integer = Asc(e.KeyChar)
         ' 8 is backspace and 48 to 57 are the digits 0 to 9. Signs and decimal points are
         ' rejected, so only whole non-negative numbers can be typed.
-        If KeyAscii <> 8 Then  ' This checks for everything except the backspace key.
-            If (KeyAscii < 48 Or KeyAscii > 57) Then
+        If KeyAscii <> CMD.BACKSPACE Then  ' This checks for everything except the backspace key.
+            If (KeyAscii < CMD.ASCII_0 Or KeyAscii > CMD.ASCII_9) Then
                 e.Handled = True  ' Rejects everything that isn't a number.
             End If
         End If

@@ -32,7 +32,7 @@ Public Class frmAbout
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         aboutControl.buildVersion = Version.getGUIVersion().ToString()
         ' Always shows "v0.2".
-        aboutControl.ImageVersion = "v" & 0.ToString() & "." & 2.ToString()
+        aboutControl.ImageVersion = "v" & TicImage.CURRENT_ISSUE_MAJOR.ToString() & "." & TicImage.CURRENT_ISSUE_MINOR.ToString()
 
         If isSplash Then
             ' The splash has no border and no licence link. The about dialog has a fixed border

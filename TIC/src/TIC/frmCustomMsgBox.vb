@@ -58,7 +58,7 @@ Namespace TIC
             Dim intInput As Integer = Asc(e.KeyChar)
             ' 8 is Backspace and 48 to 57 are the digits 0 to 9; any other key is marked handled
             ' and dropped, so minus signs and decimal points cannot be typed.
-            If intInput <> 8 AndAlso (intInput < 48 Or intInput > 57) Then e.Handled = True
+            If intInput <> CMD.BACKSPACE AndAlso (intInput < CMD.ASCII_0 Or intInput > CMD.ASCII_9) Then e.Handled = True
 
         End Sub
 
