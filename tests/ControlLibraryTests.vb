@@ -72,7 +72,7 @@ Public Class ControlLibraryTests
         For Each temperature As Integer In New Integer() {10, 250}
             Dim img As TicImage = picture(temperature, 200)
             img.Palette = ColourPalette.COLOUR_THEMES.HEATMARKER_RED
-            Dim entry As Integer() = ColourPalette.LUT_HEAMARKER_RED(temperature)
+            Dim entry As Integer() = ColourPalette.LUT_HEATMARKER_RED(temperature)
             Dim shown As Color = CType(img.ImageforDisplay, Bitmap).GetPixel(100, 100)
             Assert.Equal(Color.FromArgb(entry(50 * 3 + 2) << 2, entry(50 * 3 + 1) << 2, entry(50 * 3) << 2).ToArgb(), shown.ToArgb())
         Next

@@ -65,7 +65,7 @@ Public Class frmImageDownloadRange
     End Sub
 
     ' Sets the maximum number of images to be downloaded and the current index
-    Public WriteOnly Property setMaxIamges() As Object
+    Public WriteOnly Property setMaxImages() As Object
         Set(ByVal Value As Object)
             ' The value is converted to Decimal on assignment. Both setters must be called before
             ' the form loads, because Load copies these fields into the controls.
@@ -130,18 +130,18 @@ Public Class frmImageDownloadRange
 
     ' Handles when the text box loses focus
     Private Sub numImageSelectionCurrent_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles numImageSelectionCurrent.LostFocus
-        ValidatUserSelection(Me.numImageSelectionCurrent)
+        ValidateUserSelection(Me.numImageSelectionCurrent)
     End Sub
     Private Sub numImageSelectionStart_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles numImageSelectionStart.LostFocus
-        ValidatUserSelection(Me.numImageSelectionStart)
+        ValidateUserSelection(Me.numImageSelectionStart)
     End Sub
     Private Sub numImageSelectionEnd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles numImageSelectionEnd.LostFocus
-        ValidatUserSelection(Me.numImageSelectionEnd)
+        ValidateUserSelection(Me.numImageSelectionEnd)
     End Sub
 
     ' Validates to ensure the user has not input a range outside the boundaries of min and max 
     ' Non-descriptive variable names have been used to allow a generic function to check errors
-    Private Sub ValidatUserSelection(ByVal obj As NumericUpDown)
+    Private Sub ValidateUserSelection(ByVal obj As NumericUpDown)
         Dim tempExit, tempDefault As Decimal
         ' The branch is picked by control name. A renamed control matches no branch and leaves
         ' both values at 0.

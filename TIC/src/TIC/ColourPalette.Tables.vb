@@ -26,7 +26,7 @@ Partial Public Class ColourPalette
     Public Shared LUT_NIGHTSEEKER_RED_BLACKHOT As Integer() = ramp(Nothing, 0, 255, Color.Red, Color.Black)
     Public Shared LUT_NIGHTSEEKER_GREEN_WHITEHOT As Integer() = ramp(Nothing, 0, 255, Color.Black, Color.Lime)
     Public Shared LUT_NIGHTSEEKER_GREEN_BLACKHOT As Integer() = ramp(Nothing, 0, 255, Color.Lime, Color.Black)
-    Public Shared LUT_HEAMARKER_RED As Integer()() = heatMarker(Color.Red)
+    Public Shared LUT_HEATMARKER_RED As Integer()() = heatMarker(Color.Red)
     Public Shared LUT_HEATMARKER_SOFTRED As Integer()() = heatMarker(Color.LightCoral)
 
     ''' <summary>

@@ -135,7 +135,7 @@ Public Class ThumbnailPanel
 
         numPics = Notify.TicCmdObj.getnumPics
 
-        downloadImageRange.setMaxIamges = numPics
+        downloadImageRange.setMaxImages = numPics
 
         ' show the dialog so that code execution doesn't continue until dialog closes...
         downloadImageRange.setCurrentImage = GuiFactory.getInstance().ImgNum.Value

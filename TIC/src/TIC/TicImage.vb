@@ -467,7 +467,7 @@ Public Class TicImage
             Case ColourPalette.COLOUR_THEMES.HEATFINDER_SOFTRED_WHITEHOT
                 lut = ColourPalette.LUT_HEATFINDER_SOFTRED_WHITEHOT
             Case ColourPalette.COLOUR_THEMES.HEATMARKER_RED
-                heatmarkerLut = ColourPalette.LUT_HEAMARKER_RED
+                heatmarkerLut = ColourPalette.LUT_HEATMARKER_RED
                 lut = ColourPalette.LUT_GREYSCALE_WHITEHOT
             Case ColourPalette.COLOUR_THEMES.HEATMARKER_SOFTRED
                 heatmarkerLut = ColourPalette.LUT_HEATMARKER_SOFTRED
