@@ -294,7 +294,7 @@ Public Class ImageThumbnail
 
     End Sub
 
-    Private Sub HandleMouseUp(ByVal [Control] As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         ' A right-click on the picture opens the zoom view, and other buttons do nothing here.
         If e.Button = System.Windows.Forms.MouseButtons.Right Then

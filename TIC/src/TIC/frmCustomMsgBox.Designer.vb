@@ -17,7 +17,7 @@ Namespace TIC
         Friend WithEvents btnYes As System.Windows.Forms.Button
         Friend WithEvents btnNo As System.Windows.Forms.Button
         Friend WithEvents picMsgIcon As System.Windows.Forms.PictureBox
-        Friend WithEvents Label1 As System.Windows.Forms.Label
+        Friend WithEvents lblMessage As System.Windows.Forms.Label
         Friend WithEvents numCameraPowerUpWait As TicControlLibrary.NoCtxMnuUpDown
         Friend WithEvents lblWait As System.Windows.Forms.Label
         Friend WithEvents lblSecsMsg As System.Windows.Forms.Label
@@ -28,7 +28,7 @@ Namespace TIC
             Me.btnYes = New System.Windows.Forms.Button
             Me.btnNo = New System.Windows.Forms.Button
             Me.picMsgIcon = New System.Windows.Forms.PictureBox
-            Me.Label1 = New System.Windows.Forms.Label
+            Me.lblMessage = New System.Windows.Forms.Label
             Me.numCameraPowerUpWait = New TicControlLibrary.NoCtxMnuUpDown
             Me.lblWait = New System.Windows.Forms.Label
             Me.lblSecsMsg = New System.Windows.Forms.Label
@@ -60,13 +60,13 @@ Namespace TIC
             Me.picMsgIcon.TabIndex = 67
             Me.picMsgIcon.TabStop = False
             '
-            'Label1
+            'lblMessage
             '
-            Me.Label1.Location = New System.Drawing.Point(80, 16)
-            Me.Label1.Name = "Label1"
-            Me.Label1.Size = New System.Drawing.Size(72, 16)
-            Me.Label1.TabIndex = 3
-            Me.Label1.Text = "Reset Micro?"
+            Me.lblMessage.Location = New System.Drawing.Point(80, 16)
+            Me.lblMessage.Name = "lblMessage"
+            Me.lblMessage.Size = New System.Drawing.Size(72, 16)
+            Me.lblMessage.TabIndex = 3
+            Me.lblMessage.Text = "Reset Micro?"
             '
             'numCameraPowerUpWait
             '
@@ -106,7 +106,7 @@ Namespace TIC
             Me.Controls.Add(Me.lblSecsMsg)
             Me.Controls.Add(Me.lblWait)
             Me.Controls.Add(Me.numCameraPowerUpWait)
-            Me.Controls.Add(Me.Label1)
+            Me.Controls.Add(Me.lblMessage)
             Me.Controls.Add(Me.picMsgIcon)
             Me.Controls.Add(Me.btnNo)
             Me.Controls.Add(Me.btnYes)
