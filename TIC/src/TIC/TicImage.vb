@@ -1,7 +1,6 @@
 Imports System.Drawing.Imaging
 Imports Utilities
 Imports Utilities.Conversion.DataType
-Imports TicConfiguration
 Imports System.Runtime.InteropServices
 Imports TicControlLibrary
 

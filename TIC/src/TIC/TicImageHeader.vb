@@ -1,6 +1,5 @@
 Imports Utilities
 Imports Utilities.Conversion.DataType
-Imports TicConfiguration
 Imports TicControlLibrary
 
 Namespace TIC
