@@ -135,7 +135,7 @@ Public Class ThumbnailPanel
 
         numPics = Notify.TicCmdObj.getnumPics
 
-        downloadImageRange.setMaxIamges = numPics
+        downloadImageRange.setMaxImages = numPics
 
         ' show the dialog so that code execution doesn't continue until dialog closes...
         downloadImageRange.setCurrentImage = GuiFactory.getInstance().ImgNum.Value
@@ -280,7 +280,7 @@ Public Class ThumbnailPanel
 
     Private Sub onMultiProgressChanged(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles multiImageWorker.ProgressChanged
         ' For example, with firstPic 5, lastPic 9 and progress 7, this shows "3 Of 5".
-        GuiFactory.getInstance().getProgInfoBar().Text = LocRM.getstring("DownloadingPicture") + " " + (e.ProgressPercentage() - CInt(firstPic) + 1).ToString + " " + LocRM.getstring("Of") + " " + (CInt(lastPic) - CInt(firstPic) + 1).ToString
+        GuiFactory.getInstance().getProgInfoBar().Text = LocRM.getstring("DownloadingPicture") + " " + (e.ProgressPercentage() - firstPic + 1).ToString + " " + LocRM.getstring("Of") + " " + (lastPic - firstPic + 1).ToString
         GuiFactory.getInstance().getProgInfoBar().Refresh()
     End Sub
 
@@ -353,13 +353,11 @@ Public Class ThumbnailPanel
 
     Public Function createFromFile(ByVal path As String) As Integer
 
-        Dim controlz As Control.ControlCollection = New Control.ControlCollection(Me)
         Dim image As New TicImage(path)
         Dim pic As ImageThumbnail = New ImageThumbnail(image, False)
         Me.add(pic)
         ' Returns the version code rather than a count. The image is added whatever its version.
-        Dim version As Integer = determineVersionCompatibility(image)
-        Return version
+        Return determineVersionCompatibility(image)
 
     End Function
 

@@ -1,7 +1,6 @@
 Imports System.Drawing.Imaging
 Imports Utilities
 Imports Utilities.Conversion.DataType
-Imports TicConfiguration
 Imports System.Runtime.InteropServices
 Imports TicControlLibrary
 
@@ -438,7 +437,7 @@ Public Class TicImage
         Next
 
         img.UnlockBits(bitMapImg)      'Release the image if not needed for system efficiency purpose
-        Return CType(img, Image)
+        Return img
     End Function
 
     'Reassign colour information to the original 8-bit greyscale image using the applied palette entry
@@ -467,7 +466,7 @@ Public Class TicImage
             Case ColourPalette.COLOUR_THEMES.HEATFINDER_SOFTRED_WHITEHOT
                 lut = ColourPalette.LUT_HEATFINDER_SOFTRED_WHITEHOT
             Case ColourPalette.COLOUR_THEMES.HEATMARKER_RED
-                heatmarkerLut = ColourPalette.LUT_HEAMARKER_RED
+                heatmarkerLut = ColourPalette.LUT_HEATMARKER_RED
                 lut = ColourPalette.LUT_GREYSCALE_WHITEHOT
             Case ColourPalette.COLOUR_THEMES.HEATMARKER_SOFTRED
                 heatmarkerLut = ColourPalette.LUT_HEATMARKER_SOFTRED
@@ -528,9 +527,9 @@ Public Class TicImage
 
                 'shift each colour index left by two before dumping it into the payload for the new image!
                 'note that these are all .NET bytes and not delphi Integers
-                redIndex = CByte(redIndex << 2)
-                greenIndex = CByte(greenIndex << 2)
-                blueIndex = CByte(blueIndex << 2)
+                redIndex = redIndex << 2
+                greenIndex = greenIndex << 2
+                blueIndex = blueIndex << 2
 
                 hminputPayload.Add(redIndex)
                 hminputPayload.Add(greenIndex)

@@ -35,7 +35,6 @@ Namespace TIC
 
         Private Sub frmCustomMsgBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
             Dim tSmall As IntPtr
-            Dim lpszFile As String = "%SystemRoot%\system32\user32.dll"
 
             Dim tLarge As IntPtr
             ' Cleared on each load, so btnPressed stays empty unless Yes or No is clicked.
@@ -59,7 +58,7 @@ Namespace TIC
             Dim intInput As Integer = Asc(e.KeyChar)
             ' 8 is Backspace and 48 to 57 are the digits 0 to 9; any other key is marked handled
             ' and dropped, so minus signs and decimal points cannot be typed.
-            If intInput <> 8 AndAlso (intInput < 48 Or intInput > 57) Then e.Handled = True
+            If intInput <> CMD.BACKSPACE AndAlso (intInput < CMD.ASCII_0 Or intInput > CMD.ASCII_9) Then e.Handled = True
 
         End Sub
 
