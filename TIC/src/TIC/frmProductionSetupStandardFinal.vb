@@ -36,8 +36,7 @@ Public Class frmProductionSetupStandardFinal
                 Utilities.Test.Fail.failTest(btnStartVerdict)
             End If
         Catch ex As SiLabsException
-            Dim siEx As SiLabsException = ex
-            MsgBox(siEx.ToString, MsgBoxStyle.Exclamation, "Error")
+            MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error")
             Utilities.Test.Fail.failTest(btnStartVerdict)
         End Try
         enableControls(True)
@@ -304,9 +303,8 @@ Public Class frmProductionSetupStandardFinal
                         TicMessage.PopupMsgBox("Spatial,Temporal Enabled,  Gamma, Disabled", 1000)
                     End If
                 Catch ex As SiLabsException
-                    Dim siex As SiLabsException = ex
                     ' After a SiLabsException the error is shown, but the form still closes.
-                    MsgBox(siex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
+                    MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
                 End Try
             End If
 
@@ -353,10 +351,9 @@ Public Class frmProductionSetupStandardFinal
             Utilities.Test.Pass.passTest(verdictButton)
 
         Catch ex As SiLabsException
-            Dim siex As SiLabsException = ex
             Utilities.Test.Fail.failTest(verdictButton)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            MsgBox(siex.ToString, MsgBoxStyle.Exclamation, "Error")
+            MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error")
         Finally
             ' Controls are re-enabled after both success and a SiLabsException.
             enableControls(True)
