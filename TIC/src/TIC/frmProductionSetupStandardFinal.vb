@@ -78,7 +78,7 @@ Public Class frmProductionSetupStandardFinal
             If zoom(True) Then
                 enableControls(False)
                 focus.ShowDialog()
-                If CType(focus.TestResult, Boolean) = True Then
+                If focus.TestResult = True Then
                     testResult = True
                 Else
                     testResult = False

@@ -236,8 +236,7 @@ Public Class frmProductionSetupSubAssembly
         'write Vfid and Vskimming to camera
         Try
             modePrm.refresh()
-            ' Vfid is passed as it is; Vskimming and the Peltier set point are converted to Int32.
-            Notify.TicCmdObj.setBiasLevels(modePrm.Vfid_mode0, Convert.ToInt32(modePrm.Vskimming_mode0), Convert.ToInt32(modePrm.Peltier_set_point))
+            Notify.TicCmdObj.setBiasLevels(modePrm.Vfid_mode0, modePrm.Vskimming_mode0, modePrm.Peltier_set_point)
             TicMessage.PopupMsgBox("Writing Back Biases", 1000)
             Dim buildstatus As TicBuildStatus = Notify.TicCmdObj.getBuildStatus
             ' Only the auto sensitivity flag is changed. Polling and auto reset are passed back
@@ -304,9 +303,9 @@ Public Class frmProductionSetupSubAssembly
                         modePrm.refresh()
                         'NOT CORRECT FOR DIFFERENT MODELS
                         If Config.model = "P7150" Then
-                            Notify.TicCmdObj.setBiasLevels(8192, Convert.ToInt32(9681), Convert.ToInt32(modePrm.Peltier_set_point))
+                            Notify.TicCmdObj.setBiasLevels(8192, 9681, modePrm.Peltier_set_point)
                         Else
-                            Notify.TicCmdObj.setBiasLevels(4096, Convert.ToInt32(6926), Convert.ToInt32(modePrm.Peltier_set_point))
+                            Notify.TicCmdObj.setBiasLevels(4096, 6926, modePrm.Peltier_set_point)
                         End If
                         TicMessage.PopupMsgBox("Writing Back Biases for Mode 2", 1000)
                         Notify.TicCmdObj.setCameraMode(0)
@@ -426,7 +425,7 @@ Public Class frmProductionSetupSubAssembly
                 Notify.TicCmdObj.setCameraMode(0)
                 TicMessage.PopupMsgBox("Set Mode = 0", 1000)
                 modeProduction.refresh()
-                Notify.TicCmdObj.setBiasLevels(12287, Convert.ToInt32(13404), Convert.ToInt32(modeProduction.Peltier_set_point))
+                Notify.TicCmdObj.setBiasLevels(12287, 13404, modeProduction.Peltier_set_point)
                 TicMessage.PopupMsgBox("Writing Back Mode 0 Biases", 1000)
                 streaming(False)
 

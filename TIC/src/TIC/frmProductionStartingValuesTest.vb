@@ -137,8 +137,8 @@ Public Class frmProductionStartingValuesTest
         ModeParamsObj.refresh()
         ' The single Ulis reference spinner feeds two commands: its volts are converted to Peltier
         ' counts for the bias levels, while its own counts go to the Peltier controller.
-        Ulis30DegPeltierVolts = CType(numUlis_30deg_ref_val.VoltsValue, Integer)
-        Ulis30DegPeltierCnts = CType(PeltierConvObj.calcCounts(Ulis30DegPeltierVolts), Integer)
+        Ulis30DegPeltierVolts = numUlis_30deg_ref_val.VoltsValue
+        Ulis30DegPeltierCnts = PeltierConvObj.calcCounts(Ulis30DegPeltierVolts)
         Notify.TicCmdObj.setBiasLevels( _
         numVfid.Counts, numVSkimming.Counts, Ulis30DegPeltierCnts)  'Sets the new values values in the Camera one -time command
         Notify.TicCmdObj.setPeltierController( _
