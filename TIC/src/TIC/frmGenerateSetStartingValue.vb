@@ -29,8 +29,8 @@ Public Class frmGenerateSetStartingValue
         numUlis_30deg_ref_val.ConversionType = New Utilities.Conversion.UlisRefPoint
         ' These limits (1535 to 2077 mV) are passed as strings and converted implicitly to the
         ' property's type.
-        numUlis_30deg_ref_val.MilliVoltsMax = "2077"
-        numUlis_30deg_ref_val.MilliVoltsMin = "1535"
+        numUlis_30deg_ref_val.MilliVoltsMax = Range.ULIS_REF_UPPER
+        numUlis_30deg_ref_val.MilliVoltsMin = Range.ULIS_REF_LOWER
         numUlis_30deg_ref_val.TrackBarTickFrequency = 100
         numUlis_30deg_ref_val.TrackBarSmallChange = 100
         numUlis_30deg_ref_val.TrackBarLargeChange = 200

@@ -99,8 +99,8 @@ Public Class frmProductionStartingValuesTest
     Private Sub iniUlis_30deg_refSpinner()
         Me.numUlis_30deg_ref_val.ConversionType = New Conversion.UlisRefPoint
         ' Ulis reference range is 1535..2077 mV, stepped in 100 mV ticks.
-        Me.numUlis_30deg_ref_val.MilliVoltsMax = CType("2077", Integer)
-        Me.numUlis_30deg_ref_val.MilliVoltsMin = CType("1535", Integer)
+        Me.numUlis_30deg_ref_val.MilliVoltsMax = CType(Range.ULIS_REF_UPPER, Integer)
+        Me.numUlis_30deg_ref_val.MilliVoltsMin = CType(Range.ULIS_REF_LOWER, Integer)
         Me.numUlis_30deg_ref_val.TrackBarTickFrequency = 100
         Me.numUlis_30deg_ref_val.TrackBarSmallChange = 100
         Me.numUlis_30deg_ref_val.TrackBarLargeChange = 200
