@@ -253,8 +253,8 @@ Public Class frmProductionSetupStandardFinal
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         ' added check here because the exit button will disable spatial filter regardless of label.eeprom/CE code
-        Dim spatialFIltMode1 As Boolean = Eeprom.isUSBState()
-        If spatialFIltMode1 = True Then
+        Dim usbState As Boolean = Eeprom.isUSBState()
+        If usbState = True Then
             ' before exiting production setup, check if the VFID is calibrated.
             ' if not, we will give user a choice not to exit and cancel production setup.
 

@@ -610,7 +610,7 @@ Public Class frmProductionSetupSubAssembly
         ' Arrays declared with upper bound 3 hold four flags, indices 0 to 3.
         Dim currentSettingsArray(3) As Boolean
         Dim currentSpotArray(3) As Boolean
-        Dim USB As Boolean
+        Dim result As Boolean
         Dim DS As DisplaySettings
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -637,12 +637,12 @@ Public Class frmProductionSetupSubAssembly
             Notify.TicCmdObj.setDisplaySettings(False, DS.compile)
             Notify.TicCmdObj.setDisplaySettings(True, DS.compile)
 
-            USB = True
+            result = True
 
             Cursor.Current = Cursors.Default
 
         Catch ex As Exception
-            USB = False
+            result = False
             Cursor.Current = Cursors.Default
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 
@@ -654,17 +654,17 @@ Public Class frmProductionSetupSubAssembly
             focusTest.ShowDialog()
 
             If focusTest.TestResult Then
-                USB = True
+                result = True
             Else
-                USB = False
+                result = False
             End If
         Else
-            USB = False
+            result = False
         End If
 
         zoom(False)
 
-        If USB Then
+        If result Then
             Try
                 Cursor.Current = Cursors.WaitCursor
 
@@ -680,17 +680,17 @@ Public Class frmProductionSetupSubAssembly
                 DS.ZoomX4Authorisation = currentSpotArray(3)
                 Notify.TicCmdObj.setDisplaySettings(True, DS.compile)
 
-                USB = True
+                result = True
 
                 Cursor.Current = Cursors.Default
             Catch ex As Exception
-                USB = False
+                result = False
                 Cursor.Current = Cursors.Default
                 MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
             End Try
         End If
 
-        If USB Then
+        If result Then
             Test.Pass.passTest(btnFocusCameraResult)
         Else
             Test.Fail.failTest(btnFocusCameraResult)
