@@ -36,8 +36,7 @@ Public Class frmProductionSetupStandardFinal
                 Utilities.Test.Fail.failTest(btnStartVerdict)
             End If
         Catch ex As SiLabsException
-            Dim siEx As SiLabsException = ex
-            MsgBox(siEx.ToString, MsgBoxStyle.Exclamation, "Error")
+            MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error")
             Utilities.Test.Fail.failTest(btnStartVerdict)
         End Try
         enableControls(True)
@@ -79,7 +78,7 @@ Public Class frmProductionSetupStandardFinal
             If zoom(True) Then
                 enableControls(False)
                 focus.ShowDialog()
-                If CType(focus.TestResult, Boolean) = True Then
+                If focus.TestResult = True Then
                     testResult = True
                 Else
                     testResult = False
@@ -254,8 +253,8 @@ Public Class frmProductionSetupStandardFinal
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         ' added check here because the exit button will disable spatial filter regardless of label.eeprom/CE code
-        Dim spatialFIltMode1 As Boolean = Eeprom.isUSBState()
-        If spatialFIltMode1 = True Then
+        Dim usbState As Boolean = Eeprom.isUSBState()
+        If usbState = True Then
             ' before exiting production setup, check if the VFID is calibrated.
             ' if not, we will give user a choice not to exit and cancel production setup.
 
@@ -304,9 +303,8 @@ Public Class frmProductionSetupStandardFinal
                         TicMessage.PopupMsgBox("Spatial,Temporal Enabled,  Gamma, Disabled", 1000)
                     End If
                 Catch ex As SiLabsException
-                    Dim siex As SiLabsException = ex
                     ' After a SiLabsException the error is shown, but the form still closes.
-                    MsgBox(siex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
+                    MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
                 End Try
             End If
 
@@ -353,10 +351,9 @@ Public Class frmProductionSetupStandardFinal
             Utilities.Test.Pass.passTest(verdictButton)
 
         Catch ex As SiLabsException
-            Dim siex As SiLabsException = ex
             Utilities.Test.Fail.failTest(verdictButton)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            MsgBox(siex.ToString, MsgBoxStyle.Exclamation, "Error")
+            MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Error")
         Finally
             ' Controls are re-enabled after both success and a SiLabsException.
             enableControls(True)

@@ -99,8 +99,8 @@ Public Class frmProductionStartingValuesTest
     Private Sub iniUlis_30deg_refSpinner()
         Me.numUlis_30deg_ref_val.ConversionType = New Conversion.UlisRefPoint
         ' Ulis reference range is 1535..2077 mV, stepped in 100 mV ticks.
-        Me.numUlis_30deg_ref_val.MilliVoltsMax = CType("2077", Integer)
-        Me.numUlis_30deg_ref_val.MilliVoltsMin = CType("1535", Integer)
+        Me.numUlis_30deg_ref_val.MilliVoltsMax = CType(Range.ULIS_REF_UPPER, Integer)
+        Me.numUlis_30deg_ref_val.MilliVoltsMin = CType(Range.ULIS_REF_LOWER, Integer)
         Me.numUlis_30deg_ref_val.TrackBarTickFrequency = 100
         Me.numUlis_30deg_ref_val.TrackBarSmallChange = 100
         Me.numUlis_30deg_ref_val.TrackBarLargeChange = 200
@@ -137,8 +137,8 @@ Public Class frmProductionStartingValuesTest
         ModeParamsObj.refresh()
         ' The single Ulis reference spinner feeds two commands: its volts are converted to Peltier
         ' counts for the bias levels, while its own counts go to the Peltier controller.
-        Ulis30DegPeltierVolts = CType(numUlis_30deg_ref_val.VoltsValue, Integer)
-        Ulis30DegPeltierCnts = CType(PeltierConvObj.calcCounts(Ulis30DegPeltierVolts), Integer)
+        Ulis30DegPeltierVolts = numUlis_30deg_ref_val.VoltsValue
+        Ulis30DegPeltierCnts = PeltierConvObj.calcCounts(Ulis30DegPeltierVolts)
         Notify.TicCmdObj.setBiasLevels( _
         numVfid.Counts, numVSkimming.Counts, Ulis30DegPeltierCnts)  'Sets the new values values in the Camera one -time command
         Notify.TicCmdObj.setPeltierController( _
