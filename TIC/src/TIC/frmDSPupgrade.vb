@@ -502,7 +502,7 @@ Public Class frmDSPupgrade
         Dim imageChecksum As Integer = 0
 
         ' The largest possible sum is 1048574*255 = 267,386,370, which fits in an Integer.
-        For i As Integer = 0 To (1048576 - 2 - 1)
+        For i As Integer = 0 To (DSP_CODE_IMAGE_SIZE - DSP_CODE_IMAGE_CHECKSUM_LOCATIONS - 1)
             imageChecksum += m_dspImage(i)
         Next
 
