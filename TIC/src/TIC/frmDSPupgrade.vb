@@ -699,8 +699,7 @@ Public Class frmDSPupgrade
         ' converts a string to its ASCII bytes
         Dim encoding As New System.Text.ASCIIEncoding
         ' Non-ASCII characters become "?" (3Fh) in the output.
-        Dim bytes() As Byte = encoding.GetBytes(str)
-        Return bytes
+        Return encoding.GetBytes(str)
     End Function
 
     Private Function char2int(ByVal str As String) As Integer

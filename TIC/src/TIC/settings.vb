@@ -480,10 +480,7 @@ Namespace TIC
             ' throws InvalidOperationException on malformed XML or a different root.
             Dim ser As New XmlSerializer(newType)
 
-            Dim output As Object
-            output = ser.Deserialize(stream)
-
-            Return output
+            Return ser.Deserialize(stream)
         End Function
 
     End Class
