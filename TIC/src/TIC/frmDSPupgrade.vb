@@ -719,7 +719,7 @@ Public Class frmDSPupgrade
         strBytes = "(Hex) "
         For Each strByte In byteArray
             ' Hex adds no leading zero, so a byte 0Ah appears as "A".
-            strBytes = strBytes & Convert.ToString(Hex(strByte)) & " "
+            strBytes = strBytes & Hex(strByte) & " "
         Next
 
         getStrBytes = strBytes
