@@ -518,9 +518,9 @@ Public Class frmDSPupgrade
 
         ' block writes are sent over using 32K blocks using a commentary command
 
-        Dim tempWorkingDir As String = gui.WorkingDir & "\" & "dsp_block_image.hex"
+        Dim traceFileName As String = gui.WorkingDir & "\" & "dsp_block_image.hex"
 
-        Dim dspBlockImageIndex, byte_Renamed, cameraBlockNo As Byte
+        Dim blockChecksum, byte_Renamed, cameraBlockNo As Byte
         Dim dspByteIndex, i, cameraRetryCount As Integer
         Dim normalCamRxBuffer As New System.Collections.ArrayList
         Dim dspImageFileNo As Integer
@@ -540,7 +540,7 @@ Public Class frmDSPupgrade
             ' records.
             If (mnuMainMnuTrace.Checked) Then
                 dspImageFileNo = FreeFile()
-                FileOpen(dspImageFileNo, tempWorkingDir, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+                FileOpen(dspImageFileNo, traceFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
                 For dspByteIndex = 0 To dspImage.Count - 1
                     byte_Renamed = dspImage.Item(dspByteIndex)
                     FilePut(dspImageFileNo, byte_Renamed)
@@ -583,9 +583,9 @@ Public Class frmDSPupgrade
             ' now add the block bytes - cameraBlockNo : 0 - 31 (32768 bytes per block)
             ' dspByteIndex : Index into the DSP image - one block starts at DSP_IMAGE_BLOCK_SIZE * cameraBlockNo
             ' so dspByteIndex = cameraBlockNo * DSP_IMAGE_BLOCK_SIZE + i where i:0-32767
-            ' dspBlockImageIndex holds the XOR checksum of the block bytes
+            ' blockChecksum holds the XOR checksum of the block bytes
 
-            dspBlockImageIndex = 0
+            blockChecksum = 0
             ' Block 31 starts at 31*32768 = 1015808 and ends with the two checksum bytes, so those
             ' bytes are also sent inside the block data.
             dspByteIndex = cameraBlockNo * DSP_IMAGE_BLOCK_SIZE
@@ -593,11 +593,11 @@ Public Class frmDSPupgrade
             For i = 0 To DSP_IMAGE_BLOCK_SIZE - 1 ' (0 - 32767)
                 byte_Renamed = dspImage.Item(dspByteIndex + i)
                 applicationCode.Add(byte_Renamed)
-                dspBlockImageIndex = dspBlockImageIndex Xor byte_Renamed
+                blockChecksum = blockChecksum Xor byte_Renamed
             Next
 
             ' Filled in only after the XOR over all 32768 bytes has been computed.
-            applicationCode.Item(2) = dspBlockImageIndex
+            applicationCode.Item(2) = blockChecksum
 
             ' and initialise the normal camera reply buffer before calling the sendBlockToDsp function
             ' this should be nothing at this time of sending the command
