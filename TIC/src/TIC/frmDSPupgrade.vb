@@ -520,7 +520,7 @@ Public Class frmDSPupgrade
 
         Dim traceFileName As String = gui.WorkingDir & "\" & "dsp_block_image.hex"
 
-        Dim blockChecksum, byte_Renamed, cameraBlockNo As Byte
+        Dim blockChecksum, imageByte, cameraBlockNo As Byte
         Dim dspByteIndex, i, cameraRetryCount As Integer
         Dim normalCamRxBuffer As New System.Collections.ArrayList
         Dim dspImageFileNo As Integer
@@ -542,8 +542,8 @@ Public Class frmDSPupgrade
                 dspImageFileNo = FreeFile()
                 FileOpen(dspImageFileNo, traceFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
                 For dspByteIndex = 0 To dspImage.Count - 1
-                    byte_Renamed = dspImage.Item(dspByteIndex)
-                    FilePut(dspImageFileNo, byte_Renamed)
+                    imageByte = dspImage.Item(dspByteIndex)
+                    FilePut(dspImageFileNo, imageByte)
                 Next
 
                 FileClose(dspImageFileNo)
@@ -591,9 +591,9 @@ Public Class frmDSPupgrade
             dspByteIndex = cameraBlockNo * DSP_IMAGE_BLOCK_SIZE
 
             For i = 0 To DSP_IMAGE_BLOCK_SIZE - 1 ' (0 - 32767)
-                byte_Renamed = dspImage.Item(dspByteIndex + i)
-                applicationCode.Add(byte_Renamed)
-                blockChecksum = blockChecksum Xor byte_Renamed
+                imageByte = dspImage.Item(dspByteIndex + i)
+                applicationCode.Add(imageByte)
+                blockChecksum = blockChecksum Xor imageByte
             Next
 
             ' Filled in only after the XOR over all 32768 bytes has been computed.
