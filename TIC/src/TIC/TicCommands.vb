@@ -238,7 +238,7 @@ Namespace TIC
             ' Streaming is switched off for the upload and the previous setting is restored at the
             ' end. An exception before that point leaves streaming off.
             defaultDsp.refresh()
-            Dim vgaDsp As Boolean = defaultDsp.MPEG4StreamingVideo
+            Dim streamStatus As Boolean = defaultDsp.MPEG4StreamingVideo
             setStreamingStatus(False)
 
             Me.isDSPReady()
@@ -294,7 +294,7 @@ Namespace TIC
             Do
             Loop Until (timer.getElaspedTimeinMilliSec() >= 5000)
 
-            setStreamingStatus(vgaDsp)
+            setStreamingStatus(streamStatus)
 
         End Sub
 
@@ -1591,7 +1591,7 @@ Namespace TIC
             Dim defaultDsp As DSPParameters = New DSPParameters
 
             defaultDsp.refresh()
-            Dim vgaDsp As Boolean = defaultDsp.MPEG4StreamingVideo
+            Dim streamStatus As Boolean = defaultDsp.MPEG4StreamingVideo
             setStreamingStatus(False)
 
             Me.isDSPReady()
@@ -1631,7 +1631,7 @@ Namespace TIC
             Loop Until (timer.getElaspedTimeinMilliSec() >= 5000)
 
             returnedStatus.Add(usbIO.dspUpLoadResult())
-            setStreamingStatus(vgaDsp)
+            setStreamingStatus(streamStatus)
 
         End Sub
 
