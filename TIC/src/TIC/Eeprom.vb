@@ -35,10 +35,10 @@ Public Class Eeprom
 
                     Utilities.TicBuild.Config.model = "P7150"
 
-                    Dim tt As New DSPParameters
-                    tt.refresh()
+                    Dim dsp As New DSPParameters
+                    dsp.refresh()
                     ' Strip off fist 4 bits
-                    Dim tibHigherByte As Byte = CByte(tt.Mac_address_byte4)
+                    Dim tibHigherByte As Byte = CByte(dsp.Mac_address_byte4)
                     ' Keeps the high nibble. For example, &H9A gives &H90, which shifts to 9 and
                     ' means P7050.
                     tibHigherByte = tibHigherByte And &HF0
