@@ -26,7 +26,7 @@ Namespace TIC
         Private Const ACK_CHARACTER As Integer = 6
 
         Private Const TYPE_POSITION As Integer = 5
-#Region "TicCoManDs"
+#Region "TicCommands"
 
         Public Sub New(ByVal usbIO As UsbIOWrapper)
 
