@@ -15,7 +15,7 @@ Partial Class frmMACaddressProductType
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectBuildType As System.Windows.Forms.Label
     Friend WithEvents chkHR320 As System.Windows.Forms.CheckBox
     Friend WithEvents chkHR320_9Hz As System.Windows.Forms.CheckBox
     Friend WithEvents lblCompanyID As System.Windows.Forms.Label
@@ -31,7 +31,7 @@ Partial Class frmMACaddressProductType
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmMACaddressProductType))
         Me.chkHR320 = New System.Windows.Forms.CheckBox
         Me.chkHR320_9Hz = New System.Windows.Forms.CheckBox
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblSelectBuildType = New System.Windows.Forms.Label
         Me.lblCompanyID = New System.Windows.Forms.Label
         Me.chkHR320_SC25 = New System.Windows.Forms.CheckBox
         Me.chkHR320_SC50 = New System.Windows.Forms.CheckBox
@@ -58,16 +58,16 @@ Partial Class frmMACaddressProductType
         Me.chkHR320_9Hz.TabIndex = 1
         Me.chkHR320_9Hz.Text = "HR320 - 9Hz"
         '
-        'Label1
+        'lblSelectBuildType
         '
-        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.Label1.Location = New System.Drawing.Point(8, 8)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(224, 40)
-        Me.Label1.TabIndex = 3
-        Me.Label1.Text = "For MAC address generation Please select Argus® 4 Build Type"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblSelectBuildType.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblSelectBuildType.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.lblSelectBuildType.Location = New System.Drawing.Point(8, 8)
+        Me.lblSelectBuildType.Name = "lblSelectBuildType"
+        Me.lblSelectBuildType.Size = New System.Drawing.Size(224, 40)
+        Me.lblSelectBuildType.TabIndex = 3
+        Me.lblSelectBuildType.Text = "For MAC address generation Please select Argus® 4 Build Type"
+        Me.lblSelectBuildType.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblCompanyID
         '
@@ -122,7 +122,7 @@ Partial Class frmMACaddressProductType
         Me.Controls.Add(Me.chkHR320_SC50)
         Me.Controls.Add(Me.chkHR320_SC25)
         Me.Controls.Add(Me.lblCompanyID)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblSelectBuildType)
         Me.Controls.Add(Me.chkHR320_9Hz)
         Me.Controls.Add(Me.chkHR320)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
