@@ -17,7 +17,7 @@ Public Class Version
         Try
             ' The DLL is looked up in the current working directory, not the executable's folder,
             ' so the result depends on where the tool was started from.
-            fvi = FileVersionInfo.GetVersionInfo(System.Environment.CurrentDirectory.ToString & "\" & "SiUSBXp.dll")
+            fvi = FileVersionInfo.GetVersionInfo(System.Environment.CurrentDirectory & "\" & "SiUSBXp.dll")
             getDLLVersion = fvi.FileVersion
         Catch e As IO.FileNotFoundException
             ' Only a missing file gives "???". Any other exception reaches the caller.

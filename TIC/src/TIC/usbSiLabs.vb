@@ -170,7 +170,7 @@ Public Class UsbSiLabs
                 myException = New SiLabsException(CType(status, SiLabsException.Reason))
                 Log.write("Open Failed " & myException.ToString & " [HANDLE=" & deviceHandle.ToString() & "]")
                 ' The saved registry handle is logged only to help diagnose a failed open.
-                Log.write("Last Saved Good Handle=" & GetSetting("TIC", "USB", "Handle", "").ToString())
+                Log.write("Last Saved Good Handle=" & GetSetting("TIC", "USB", "Handle", ""))
                 Throw myException
             End If
             'if open is successful initialize the device
