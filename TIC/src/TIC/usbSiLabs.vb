@@ -209,9 +209,8 @@ Public Class UsbSiLabs
         Dim queueStatus As UInt32
         status = SI_CheckRXQueue(deviceHandle, numBytesInQueue, queueStatus)
         If status <> STATUS_OK Then Throw New SiLabsException(CType(status, SiLabsException.Reason))
-        ' The count goes through a string into Integer, so a count above Integer.MaxValue raises
-        ' an OverflowException.
-        Return CInt(Convert.ToString(numBytesInQueue))
+        ' A count above Integer.MaxValue raises an OverflowException.
+        Return CInt(numBytesInQueue)
 
     End Function
 
