@@ -258,7 +258,6 @@ Public Class UsbSiLabs
         End If
 
         'add read bytes to buffer
-        byteCounter = 0
         ' Bytes are appended after whatever the caller's list already holds.
         For byteCounter = 0 To UBound(buffer)
             dataStore.Add(buffer(byteCounter))
