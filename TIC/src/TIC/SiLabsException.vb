@@ -24,11 +24,11 @@ Public Class SiLabsException
                 theErrorString = LocRM.GetString("ExceptionCameraNotConnected")
             ' 1 To 15 is SI_INVALID_HANDLE through NOT_ALL_DATA_REQUESTED_WAS_WRITTEN, because
             ' those members are numbered implicitly from 1.
-            Case 1 To 15
+            Case Reason.SI_INVALID_HANDLE To Reason.NOT_ALL_DATA_REQUESTED_WAS_WRITTEN
                 theErrorString = LocRM.GetString("ExceptionUSBError") 'standar si labs errors should not happen
             ' 16 To 21 is INCORRECT_HEADER_RECEIVED through BYTE_STUFFING_ERROR_RECEIVED; adding
             ' an enum member before NAK_RECEIVED shifts these values.
-            Case 16 To 21
+            Case Reason.INCORRECT_HEADER_RECEIVED To Reason.BYTE_STUFFING_ERROR_RECEIVED
                 theErrorString = LocRM.GetString("ExceptionCameraDataCorrupt")
             Case Reason.NAK_RECEIVED
                 theErrorString = LocRM.GetString("ExceptionCameraNAK")
