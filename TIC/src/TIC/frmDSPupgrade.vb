@@ -149,11 +149,11 @@ Public Class frmDSPupgrade
         threadSendDspImage.RunWorkerAsync()
     End Sub
 
-    Private Sub treadSendDspImageDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadSendDspImage.DoWork
+    Private Sub threadSendDspImageDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadSendDspImage.DoWork
         SendDSPImage(m_dspImage)
     End Sub
 
-    Private Sub treadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
+    Private Sub threadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
 
         If (Not e.Error Is Nothing) Then
             ' An error occured on the send thread
