@@ -149,11 +149,11 @@ Public Class frmDSPupgrade
         threadSendDspImage.RunWorkerAsync()
     End Sub
 
-    Private Sub treadSendDspImageDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadSendDspImage.DoWork
+    Private Sub threadSendDspImageDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles threadSendDspImage.DoWork
         SendDSPImage(m_dspImage)
     End Sub
 
-    Private Sub treadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
+    Private Sub threadSendDspImageRunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadSendDspImage.RunWorkerCompleted
 
         If (Not e.Error Is Nothing) Then
             ' An error occured on the send thread
@@ -502,7 +502,7 @@ Public Class frmDSPupgrade
         Dim imageChecksum As Integer = 0
 
         ' The largest possible sum is 1048574*255 = 267,386,370, which fits in an Integer.
-        For i As Integer = 0 To (1048576 - 2 - 1)
+        For i As Integer = 0 To (DSP_CODE_IMAGE_SIZE - DSP_CODE_IMAGE_CHECKSUM_LOCATIONS - 1)
             imageChecksum += m_dspImage(i)
         Next
 
@@ -518,9 +518,9 @@ Public Class frmDSPupgrade
 
         ' block writes are sent over using 32K blocks using a commentary command
 
-        Dim tempWorkingDir As String = gui.WorkingDir & "\" & "dsp_block_image.hex"
+        Dim traceFileName As String = gui.WorkingDir & "\" & "dsp_block_image.hex"
 
-        Dim dspBlockImageIndex, byte_Renamed, cameraBlockNo As Byte
+        Dim blockChecksum, imageByte, cameraBlockNo As Byte
         Dim dspByteIndex, i, cameraRetryCount As Integer
         Dim normalCamRxBuffer As New System.Collections.ArrayList
         Dim dspImageFileNo As Integer
@@ -540,10 +540,10 @@ Public Class frmDSPupgrade
             ' records.
             If (mnuMainMnuTrace.Checked) Then
                 dspImageFileNo = FreeFile()
-                FileOpen(dspImageFileNo, tempWorkingDir, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+                FileOpen(dspImageFileNo, traceFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
                 For dspByteIndex = 0 To dspImage.Count - 1
-                    byte_Renamed = dspImage.Item(dspByteIndex)
-                    FilePut(dspImageFileNo, byte_Renamed)
+                    imageByte = dspImage.Item(dspByteIndex)
+                    FilePut(dspImageFileNo, imageByte)
                 Next
 
                 FileClose(dspImageFileNo)
@@ -583,21 +583,21 @@ Public Class frmDSPupgrade
             ' now add the block bytes - cameraBlockNo : 0 - 31 (32768 bytes per block)
             ' dspByteIndex : Index into the DSP image - one block starts at DSP_IMAGE_BLOCK_SIZE * cameraBlockNo
             ' so dspByteIndex = cameraBlockNo * DSP_IMAGE_BLOCK_SIZE + i where i:0-32767
-            ' dspBlockImageIndex holds the XOR checksum of the block bytes
+            ' blockChecksum holds the XOR checksum of the block bytes
 
-            dspBlockImageIndex = 0
+            blockChecksum = 0
             ' Block 31 starts at 31*32768 = 1015808 and ends with the two checksum bytes, so those
             ' bytes are also sent inside the block data.
             dspByteIndex = cameraBlockNo * DSP_IMAGE_BLOCK_SIZE
 
             For i = 0 To DSP_IMAGE_BLOCK_SIZE - 1 ' (0 - 32767)
-                byte_Renamed = dspImage.Item(dspByteIndex + i)
-                applicationCode.Add(byte_Renamed)
-                dspBlockImageIndex = dspBlockImageIndex Xor byte_Renamed
+                imageByte = dspImage.Item(dspByteIndex + i)
+                applicationCode.Add(imageByte)
+                blockChecksum = blockChecksum Xor imageByte
             Next
 
             ' Filled in only after the XOR over all 32768 bytes has been computed.
-            applicationCode.Item(2) = dspBlockImageIndex
+            applicationCode.Item(2) = blockChecksum
 
             ' and initialise the normal camera reply buffer before calling the sendBlockToDsp function
             ' this should be nothing at this time of sending the command
@@ -699,8 +699,7 @@ Public Class frmDSPupgrade
         ' converts a string to its ASCII bytes
         Dim encoding As New System.Text.ASCIIEncoding
         ' Non-ASCII characters become "?" (3Fh) in the output.
-        Dim bytes() As Byte = encoding.GetBytes(str)
-        Return bytes
+        Return encoding.GetBytes(str)
     End Function
 
     Private Function char2int(ByVal str As String) As Integer
@@ -720,7 +719,7 @@ Public Class frmDSPupgrade
         strBytes = "(Hex) "
         For Each strByte In byteArray
             ' Hex adds no leading zero, so a byte 0Ah appears as "A".
-            strBytes = strBytes & Convert.ToString(Hex(strByte)) & " "
+            strBytes = strBytes & Hex(strByte) & " "
         Next
 
         getStrBytes = strBytes

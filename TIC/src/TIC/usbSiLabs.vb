@@ -170,7 +170,7 @@ Public Class UsbSiLabs
                 myException = New SiLabsException(CType(status, SiLabsException.Reason))
                 Log.write("Open Failed " & myException.ToString & " [HANDLE=" & deviceHandle.ToString() & "]")
                 ' The saved registry handle is logged only to help diagnose a failed open.
-                Log.write("Last Saved Good Handle=" & GetSetting("TIC", "USB", "Handle", "").ToString())
+                Log.write("Last Saved Good Handle=" & GetSetting("TIC", "USB", "Handle", ""))
                 Throw myException
             End If
             'if open is successful initialize the device
@@ -209,9 +209,8 @@ Public Class UsbSiLabs
         Dim queueStatus As UInt32
         status = SI_CheckRXQueue(deviceHandle, numBytesInQueue, queueStatus)
         If status <> STATUS_OK Then Throw New SiLabsException(CType(status, SiLabsException.Reason))
-        ' The count goes through a string into Integer, so a count above Integer.MaxValue raises
-        ' an OverflowException.
-        Return CInt(Convert.ToString(numBytesInQueue))
+        ' A count above Integer.MaxValue raises an OverflowException.
+        Return CInt(numBytesInQueue)
 
     End Function
 
@@ -259,7 +258,6 @@ Public Class UsbSiLabs
         End If
 
         'add read bytes to buffer
-        byteCounter = 0
         ' Bytes are appended after whatever the caller's list already holds.
         For byteCounter = 0 To UBound(buffer)
             dataStore.Add(buffer(byteCounter))
