@@ -211,12 +211,17 @@ Public Class FirstSetupTests
             Assert.Equal("PASS", mark(setup, "btnMode0Result"))
 
             ' The camera stops answering before the biases are written: the window says so, still
-            ' closes, and the step fails.
-            onDialog(Function(f) TypeOf f Is RALLEREX.frmProductionSetHistogramTest, Sub(f)
-                                                                                        GuiFactory.getInstance().getNotifier().USBConnectionObj.close()
-                                                                                        onDialog("MessageBoxForm", "OK")
-                                                                                        click(f, "btnCalibVoltsWrite")
-                                                                                    End Sub)
+            ' closes, and the step fails. The window's Load ends in a pop-up, so this waits for the
+            ' window to be shown.
+            onDialog(Function(f) f.Controls.OfType(Of Label)().Any(Function(l) l.Text = "Mode Initialisation Complete."),
+                     Sub(box)
+                         Dim review As Form = Application.OpenForms.OfType(Of RALLEREX.frmProductionSetHistogramTest)().Last()
+                         AddHandler review.Shown, Sub()
+                                                      GuiFactory.getInstance().getNotifier().USBConnectionObj.close()
+                                                      onDialog("MessageBoxForm", "OK")
+                                                      click(review, "btnCalibVoltsWrite")
+                                                  End Sub
+                     End Sub)
             click(setup, "btnMode0SensorSetup")
             Assert.Equal("FAIL", mark(setup, "btnMode0SensorSetupResult"))
         Finally
