@@ -120,9 +120,9 @@ Public Class frmProductionTicBuildType
     End Sub
 
     ''' <summary>
-    ''' Reads the groups that the engineering window reads back (frmEngineering.10.vb
+    ''' Reads the groups that the engineering window reads back (frmEngineering.InitFileLoadAndTECless.vb
     ''' loadCameraSettingCSV) and maps their rows as its display settings write does
-    ''' (frmEngineering.6.vb writeDisplaySettings).
+    ''' (frmEngineering.DisplayCalibrationPixel.vb writeDisplaySettings).
     ''' </summary>
     Private Sub readConfigFile(ByVal fileName As String, ByVal settings As DisplaySettings)
         Dim sr As New System.IO.StreamReader(fileName)
