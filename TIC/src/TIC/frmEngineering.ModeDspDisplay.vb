@@ -1,5 +1,7 @@
 Imports System
 Imports System.Data
+Imports System.Data.SqlClient
+Imports System.Data.OleDb
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports TicControlLibrary
