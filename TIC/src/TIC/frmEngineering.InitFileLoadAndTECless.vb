@@ -494,7 +494,6 @@ Partial Public Class frmEngineering
 
             Notify.TicCmdObj.getSensorData(data)
             val = data(0) And &H7F              'Mask off H flip bit (MSB) - Debug
-            val = System.Convert.ToByte(System.Convert.ToDecimal(val))
             ' With a caller only the tabCal position spinners are updated. The flip, step and tint
             ' controls of this tab are left as they were.
             If caller Is Nothing Then
@@ -513,7 +512,6 @@ Partial Public Class frmEngineering
             End If
 
             val = data(1) And &H7F              'Mask off V flip bit (MSB)
-            val = System.Convert.ToByte(System.Convert.ToDecimal(val))   'debug
             If caller Is Nothing Then
                 numVerticalPosition.Value = CDec(val)
             Else

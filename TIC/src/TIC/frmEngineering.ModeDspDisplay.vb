@@ -239,7 +239,7 @@ Partial Public Class frmEngineering
 			Cursor.Current = Cursors.Default
 			' A NAK reason means the camera rejected a value, so it is reported as out of range.
 			' Any other reason shows the full exception text.
-			If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+			If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 				MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 			Else
 				MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
@@ -258,7 +258,7 @@ Partial Public Class frmEngineering
 			TicMessage.PopupMsgBox("Settings successfully applied to the Camera.", 1000)
 		Catch ex As SiLabsException
 			Cursor.Current = Cursors.Default
-			If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+			If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 				MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 			Else
 				MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
@@ -358,7 +358,7 @@ Partial Public Class frmEngineering
 				readDspSettings(Nothing)
 				TicMessage.PopupMsgBox("Settings successfully applied to the Camera.", 1000)
 			Catch ex As SiLabsException
-				If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+				If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 					MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 				Else
 					MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
