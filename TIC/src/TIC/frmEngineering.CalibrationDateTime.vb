@@ -28,8 +28,8 @@ Partial Public Class frmEngineering
                 Return
             End If
             'Check values are in steps of 2
-            If (numDynCalRate1.Value Mod 2 <> 0) Or (numDynCalRate2.Value Mod 2 <> 0) Or (numDynCalRate3.Value Mod 2 <> 0) Or (numDynCalRate4.Value Mod 2 <> 0) Then
-                btnUpdateDynCalRate.BalloonTitle = "Cannot Proceed Rate(s) must be in steps of " & 2.ToString & " only"
+            If (numDynCalRate1.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate2.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate3.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate4.Value Mod DYNAMIC_RATE_STEPS <> 0) Then
+                btnUpdateDynCalRate.BalloonTitle = "Cannot Proceed Rate(s) must be in steps of " & DYNAMIC_RATE_STEPS.ToString & " only"
                 btnUpdateDynCalRate.BalloonContent = "Change appropraite rate(s)."
                 btnUpdateDynCalRate.showBalloonHelp()
                 Return
@@ -37,7 +37,7 @@ Partial Public Class frmEngineering
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
             ' Rates are entered in steps of 2 and sent halved, so 10 goes to the camera as 5; the
             ' parity check above makes every half whole.
-            Notify.TicCmdObj.setDynamicCalRate(numDynCalRate1.Value / 2, numDynCalRate2.Value / 2, numDynCalRate3.Value / 2, numDynCalRate4.Value / 2)
+            Notify.TicCmdObj.setDynamicCalRate(numDynCalRate1.Value / DYNAMIC_RATE_STEPS, numDynCalRate2.Value / DYNAMIC_RATE_STEPS, numDynCalRate3.Value / DYNAMIC_RATE_STEPS, numDynCalRate4.Value / DYNAMIC_RATE_STEPS)
             Windows.Forms.Cursor.Current = Cursors.Default
             TicMessage.PopupMsgBox("Successfully Applied.", 200)
         Catch exc As SiLabsException

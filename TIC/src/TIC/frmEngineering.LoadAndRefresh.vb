@@ -685,13 +685,13 @@ Partial Public Class frmEngineering
         '
         ' Hence for the TIC, with an offset of 0:
         ' theoretical / arbitrary estimated true value = stored value + (default) offset value
-        numDynCalRate1.Value = (calibParams.Dynamic_rate_one * 2)
+        numDynCalRate1.Value = (calibParams.Dynamic_rate_one * DYNAMIC_RATE_STEPS)
         ' Each rate is shown at twice its stored value. A stored 250 gives 500, the top of the 0
         ' to 500 (s) range set in iniRange, so any stored value above 250 lands outside that
         ' range.
-        numDynCalRate2.Value = (calibParams.Dynamic_rate_two * 2)
-        numDynCalRate3.Value = (calibParams.Dynamic_rate_three * 2)
-        numDynCalRate4.Value = (calibParams.Dynamic_rate_four * 2)
+        numDynCalRate2.Value = (calibParams.Dynamic_rate_two * DYNAMIC_RATE_STEPS)
+        numDynCalRate3.Value = (calibParams.Dynamic_rate_three * DYNAMIC_RATE_STEPS)
+        numDynCalRate4.Value = (calibParams.Dynamic_rate_four * DYNAMIC_RATE_STEPS)
 
         ' Temperature Calibration, the TIC neuCs do not have temperatures,
         ' but we do have fixed ADC counts associated
