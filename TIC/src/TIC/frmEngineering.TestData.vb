@@ -275,11 +275,11 @@ Partial Public Class frmEngineering
 
 
 #Region "Calibration"
-    Private Sub btnSavePositions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyPositions.Click
+    Private Sub btnApplyPositions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyPositions.Click
         ApplySensorParameter(numHorizontalPositiontabCal.Value, numVerticalPositiontabCal.Value, grpCalibrateBoresight.Text)
     End Sub
 
-    Private Sub btnSaveHistogramLimits_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyHistogramLimits.Click
+    Private Sub btnApplyHistogramLimits_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyHistogramLimits.Click
         Try
             Cursor.Current = Cursors.WaitCursor
             ' Only SiLabsException is handled here; any other exception reaches the caller.
