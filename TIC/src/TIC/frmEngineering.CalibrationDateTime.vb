@@ -441,13 +441,13 @@ Partial Public Class frmEngineering
         Dim ai As ArrayList
         Dim Count As Integer
         Dim Groups As Integer
-        Dim BreakPoint As String
+        Dim summaryText As String
 
         txtDeadPixelSummary.Clear()
         txtDeadPixelSummary.SelectedText = "DEAD PIXEL SUMMARY " & vbCr & vbCr
         ' The same header goes into the text box and the message text, so the final message box
         ' repeats what was shown.
-        BreakPoint = "DEAD PIXEL SUMMARY " & vbCr & vbCr
+        summaryText = "DEAD PIXEL SUMMARY " & vbCr & vbCr
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -460,17 +460,17 @@ Partial Public Class frmEngineering
             txtDeadPixelSummary.SelectedText = "Dead Pixel Count = " & Count.ToString & vbCr
             txtDeadPixelSummary.SelectedText = "Dead Pixel Groups = " & Groups.ToString
 
-            BreakPoint = BreakPoint & "Count: " & Count.ToString & " Groups: " & Groups.ToString
+            summaryText = summaryText & "Count: " & Count.ToString & " Groups: " & Groups.ToString
 
         Catch SiExc As SiLabsException
             txtDeadPixelSummary.Clear()
             txtDeadPixelSummary.SelectedText = SiExc.ToString
-            BreakPoint = BreakPoint & SiExc.ToString
+            summaryText = summaryText & SiExc.ToString
             Cursor.Current = Cursors.Default
         Finally
             ' Runs on success and failure, so the summary or the error is always shown in a
             ' message box.
-            MsgBox(BreakPoint)
+            MsgBox(summaryText)
         End Try
 
     End Sub

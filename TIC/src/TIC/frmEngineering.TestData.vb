@@ -160,11 +160,11 @@ Partial Public Class frmEngineering
     ''' </summary>
     Private Sub writecsvfile(ByVal csvfile As String, ByVal str As String)
         If File.Exists(csvfile) Then File.SetAttributes(csvfile, FileAttributes.Normal)
-        Dim titFile As New IO.FileStream(csvfile, FileMode.Append)
-        Dim titStream As New IO.StreamWriter(titFile)
-        titStream.Write(str)
-        titStream.Flush()
-        titStream.Close()
+        Dim csvStream As New IO.FileStream(csvfile, FileMode.Append)
+        Dim csvWriter As New IO.StreamWriter(csvStream)
+        csvWriter.Write(str)
+        csvWriter.Flush()
+        csvWriter.Close()
         File.SetAttributes(csvfile, FileAttributes.ReadOnly)
     End Sub
 
