@@ -165,7 +165,6 @@ Partial Public Class frmEngineering
 		Dim datacvtStates As ArrayList
 		Dim GainReg As Byte
 		Dim IntegrationReg As Integer
-		Dim RAMMode3 As Integer
 
 		modeParams = New ModeParameters
 		datacvtStates = New ArrayList
@@ -202,18 +201,17 @@ Partial Public Class frmEngineering
 					' written to modes 0, 1 and 2.
 					IntegrationReg = datacvtStates(5) << 16
 					IntegrationReg = IntegrationReg Or datacvtStates(6)
-					RAMMode3 = IntegrationReg
 					' Each mode gets its own FID, skimming and gain values. The Peltier set point
 					' and the integration word are the same for all three modes.
-					Notify.TicCmdObj.setModeSettings(0, FidMode0.Counts, SkimMode0.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(0, FidMode0.Counts, SkimMode0.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(1, datacvtStates)
 					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode1ModesTab.Text)
-					Notify.TicCmdObj.setModeSettings(1, FidMode1.Counts, SkimMode1.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(1, FidMode1.Counts, SkimMode1.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(2, datacvtStates)
 					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode2ModesTab.Text)
-					Notify.TicCmdObj.setModeSettings(2, FidMode2.Counts, SkimMode2.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(2, FidMode2.Counts, SkimMode2.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 				End If
 
 				' FID and skimming values are written for all four modes here on every model. On
