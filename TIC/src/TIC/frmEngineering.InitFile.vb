@@ -75,11 +75,11 @@ Partial Public Class frmEngineering
 
                 Next
 
-                ' Brightness is stored 1-based and the reader at 330 subtracts 1 again. For
+                ' Brightness is stored 1-based and the reader subtracts 1 again. For
                 ' example, index 2 writes "Brightness,3,".
                 DSPParameterWrite.WriteLine(lblBrightness.Text & "," & cmbBrightness.SelectedIndex + 1 & ",")
                 ' The value written is a DisplaySettings.COLOUR member rather than the list index:
-                ' index 0 writes WHITE and any other index writes BLACK. The reader at 334 assigns
+                ' index 0 writes WHITE and any other index writes BLACK. The reader assigns
                 ' the stored value straight to SelectedIndex.
                 DSPParameterWrite.Write(lblTextColour.Text & "," & IIf(cmbTextColour.SelectedIndex = 0, DisplaySettings.COLOUR.WHITE, DisplaySettings.COLOUR.BLACK))
                 DSPParameterWrite.WriteLine("," + "0 - " & cmbTextColour.Items(0) & ",")
@@ -466,7 +466,7 @@ Partial Public Class frmEngineering
                 Dim splituinttoIParray As Integer
                 For splituinttoIParray = 0 To ipAddressParamInputArray.Length - 1
                     ' A part that is not numeric throws InvalidCastException. Fewer than four
-                    ' parts makes the IPArray(3) check at 421 throw. Neither is a SiLabsException,
+                    ' parts makes the IPArray(3) check throw. Neither is a SiLabsException,
                     ' so the handler below does not catch them.
                     IPArray.Add(CInt(ipAddressParamInputArray(splituinttoIParray)))
                 Next
