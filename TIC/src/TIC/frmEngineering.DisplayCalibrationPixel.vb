@@ -483,9 +483,9 @@ Partial Public Class frmEngineering
                 killPixDataGrid.Select(hti.Row)
                 ' Grid column 1 becomes pixelLocation.X and column 2 becomes pixelLocation.Y, used
                 ' by the Go To and Restore menu items.
-                currentColumn = CInt(killPixDataGrid.Item(hti.Row, 1))
-                currentRow = CInt(killPixDataGrid.Item(hti.Row, 2))
-                pixelLocation = New Point(currentColumn, currentRow)
+                currentRow = CInt(killPixDataGrid.Item(hti.Row, 1))
+                currentColumn = CInt(killPixDataGrid.Item(hti.Row, 2))
+                pixelLocation = New Point(currentRow, currentColumn)
                 previousRow = hti.Row
             End If
         Catch ex As Exception
