@@ -372,7 +372,7 @@ Public Class EngineeringTests
     <Fact>
     Public Sub CalibrationLensStateIsSentAndShutterTypeIsReadBack()
         onTab("tabCalibration", Sub()
-            ctl("RadioButton2").Checked = True
+            ctl("optClosedLens").Checked = True
             click("btnApplyLensState")
             Assert.Contains("Settings successfully applied to the Camera.", messages)
             Dim piezo As Boolean = ctl("radbtnShutterMotorPiezo").Checked
@@ -915,7 +915,7 @@ Public Class EngineeringTests
         onTab("tabCalibration", Sub()
             click("btnUpdateDynCalRate")
             Assert.True(SaveSettingsPending.State)
-            Dim sent As String = logged(Sub() click("MenuItem2"))
+            Dim sent As String = logged(Sub() click("mItemExit"))
             Assert.Contains("saveCurrentSettings", sent)
             Assert.Contains("SaveDisplaySettings-Customer", sent)
             Assert.False(SaveSettingsPending.State)

@@ -41,7 +41,7 @@ Partial Class frmEngineering
     Friend WithEvents btnNewDspCode As System.Windows.Forms.Button
     Friend WithEvents btnSaveCustomerSplash As System.Windows.Forms.Button
     Friend WithEvents lblOnsetTemperatures As System.Windows.Forms.Label
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mItemExit As System.Windows.Forms.MenuItem
     Friend WithEvents numLower As TicControlLibrary.TicSpinner
     Friend WithEvents numUpper As TicControlLibrary.TicSpinner
     Friend WithEvents lblLower As System.Windows.Forms.Label

@@ -118,7 +118,7 @@ Partial Public Class frmEngineering
     ' <summary>Exit Menu item (File\Exit) event handler</summary>
     ' <param name="sender">Not used.</param>
     ' <param name="e">Not used.</param>
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub mItemExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mItemExit.Click
         Me.Close()
     End Sub
 

@@ -138,7 +138,7 @@ Partial Class frmEngineering
         Me.btnDisplayHistogram = New Button
         Me.btnRemoveHistogram = New Button
         Me.optOpenLens = New RadioButton
-        Me.RadioButton2 = New RadioButton
+        Me.optClosedLens = New RadioButton
         Me.btnApplyLensState = New Button
         Me.btnDisplayMTF = New Button
         Me.radbtnShutterMotorSolenoid = New RadioButton
@@ -376,7 +376,7 @@ Partial Class frmEngineering
         Me.mItemOpenFile = New MenuItem
         Me.mItemSaveFile = New MenuItem
         Me.MenuItem7 = New MenuItem
-        Me.MenuItem2 = New MenuItem
+        Me.mItemExit = New MenuItem
         Me.mItmEnableLog = New MenuItem
         Me.mItmLog = New MenuItem
         Me.contextMnuTECless = New ContextMenu
@@ -710,13 +710,13 @@ Partial Class frmEngineering
         'grpbox
         Me.optOpenLens.Bounds = New Rectangle(8, 20, 136, 20)
         Me.optOpenLens.Text = "Force open"
-        Me.RadioButton2.Bounds = New Rectangle(8, 42, 136, 20)
-        Me.RadioButton2.Text = "Force closed"
+        Me.optClosedLens.Bounds = New Rectangle(8, 42, 136, 20)
+        Me.optClosedLens.Text = "Force closed"
         Me.btnApplyLensState.Bounds = New Rectangle(8, 66, 136, 26)
         Me.btnApplyLensState.Text = "Apply Lens State"
         Me.btnDisplayMTF.Bounds = New Rectangle(8, 98, 136, 26)
         Me.btnDisplayMTF.Text = "MTF / Focus Check"
-        Me.grpbox.Controls.AddRange(New Control() {Me.optOpenLens, Me.RadioButton2, Me.btnApplyLensState, Me.btnDisplayMTF})
+        Me.grpbox.Controls.AddRange(New Control() {Me.optOpenLens, Me.optClosedLens, Me.btnApplyLensState, Me.btnDisplayMTF})
         '
         'GroupBox13
         Me.radbtnShutterMotorSolenoid.Bounds = New Rectangle(8, 22, 100, 20)
@@ -1348,8 +1348,8 @@ Partial Class frmEngineering
         Me.mItemOpenFile.Text = "&Open Settings..."
         Me.mItemSaveFile.Text = "&Save Settings..."
         Me.MenuItem7.Text = "-"
-        Me.MenuItem2.Text = "E&xit"
-        Me.MenuItem4.MenuItems.AddRange(New MenuItem() {Me.mItemRefresh, Me.mItemOpenFile, Me.mItemSaveFile, Me.MenuItem7, Me.MenuItem2})
+        Me.mItemExit.Text = "E&xit"
+        Me.MenuItem4.MenuItems.AddRange(New MenuItem() {Me.mItemRefresh, Me.mItemOpenFile, Me.mItemSaveFile, Me.MenuItem7, Me.mItemExit})
         Me.mItmEnableLog.Text = "&Enable Logging"
         Me.mItmLog.Text = "&View Log"
         Me.MenuItem1.MenuItems.AddRange(New MenuItem() {Me.mItmEnableLog, Me.mItmLog})

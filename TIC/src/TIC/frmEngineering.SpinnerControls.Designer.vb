@@ -50,7 +50,7 @@ Partial Class frmEngineering
     Friend WithEvents Label38 As System.Windows.Forms.Label
     Friend WithEvents Label39 As System.Windows.Forms.Label
     Friend WithEvents grpbox As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents optClosedLens As System.Windows.Forms.RadioButton
     Friend WithEvents optOpenLens As System.Windows.Forms.RadioButton
     Friend WithEvents btnApplyLensState As System.Windows.Forms.Button
     Friend WithEvents numCalibColdTemp As TicControlLibrary.TicSpinner
