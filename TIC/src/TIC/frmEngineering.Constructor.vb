@@ -1,7 +1,7 @@
 Imports TicControlLibrary.TicButton
 Imports TicControlLibrary.TicPictureBox
 Imports System.Math
-Imports BalloonNet.BalloonHelp
+Imports Balloon.NET.BalloonHelp
 Imports Microsoft.Win32
 Imports System.Drawing.Drawing2D
 Imports System.ComponentModel
