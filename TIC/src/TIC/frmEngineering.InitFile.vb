@@ -472,7 +472,7 @@ Partial Public Class frmEngineering
                 Next
 
                 ' Values above 255 are stopped here, before anything is sent to the camera.
-                If (IPArray(0) > 255) Or (IPArray(1) > 255) Or (IPArray(2) > 255) Or (IPArray(3) > 255) Then
+                If (IPArray(0) > Range.IPaddress_Byte_Upper) Or (IPArray(1) > Range.IPaddress_Byte_Upper) Or (IPArray(2) > Range.IPaddress_Byte_Upper) Or (IPArray(3) > Range.IPaddress_Byte_Upper) Then
                     TicMessage.PopupErrorMsgBox("Error: Invalid IP address, range must be 0 - 255", 4000)
 
                 Else

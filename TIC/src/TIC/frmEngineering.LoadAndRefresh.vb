@@ -216,125 +216,125 @@ Partial Public Class frmEngineering
 
 
         'Dynamic Calibration On Rates
-        numDynCalRate1.UpperLimit = CInt("500")
-        numDynCalRate1.LowerLimit = CInt("0")
+        numDynCalRate1.UpperLimit = CInt(Range.DYNAMIC_UPDATE_RATE_1_UPPER)
+        numDynCalRate1.LowerLimit = CInt(Range.DYNAMIC_UPDATE_RATE_1_LOWER)
         numDynCalRate1.Units = "(s)"
-        numDynCalRate2.UpperLimit = CInt("500")
-        numDynCalRate2.LowerLimit = CInt("0")
+        numDynCalRate2.UpperLimit = CInt(Range.DYNAMIC_UPDATE_RATE_2_UPPER)
+        numDynCalRate2.LowerLimit = CInt(Range.DYNAMIC_UPDATE_RATE_2_LOWER)
         numDynCalRate2.Units = "(s)"
-        numDynCalRate3.UpperLimit = CInt("500")
-        numDynCalRate3.LowerLimit = CInt("0")
+        numDynCalRate3.UpperLimit = CInt(Range.DYNAMIC_UPDATE_RATE_3_UPPER)
+        numDynCalRate3.LowerLimit = CInt(Range.DYNAMIC_UPDATE_RATE_3_LOWER)
         numDynCalRate3.Units = "(s)"
-        numDynCalRate4.UpperLimit = CInt("500")
-        numDynCalRate4.LowerLimit = CInt("0")
+        numDynCalRate4.UpperLimit = CInt(Range.DYNAMIC_UPDATE_RATE_4_UPPER)
+        numDynCalRate4.LowerLimit = CInt(Range.DYNAMIC_UPDATE_RATE_4_LOWER)
         numDynCalRate4.Units = "(s)"
 
         'DSP
-        numSpatialFilterMode.UpperLimit = 4
-        numSpatialFilterMode.LowerLimit = 1
-        numTemporalFilterMode.UpperLimit = 8
-        numTemporalFilterMode.LowerLimit = 1
-        numGammaFilterMode.UpperLimit = 3
-        numGammaFilterMode.LowerLimit = 1
+        numSpatialFilterMode.UpperLimit = Range.SPATIAL_FILTER_MODE_UPPER
+        numSpatialFilterMode.LowerLimit = Range.SPATIAL_FILTER_MODE_LOWER
+        numTemporalFilterMode.UpperLimit = Range.TEMPORAL_FILTER_MODE_UPPER
+        numTemporalFilterMode.LowerLimit = Range.TEMPORAL_FILTER_MODE_LOWER
+        numGammaFilterMode.UpperLimit = Range.GAMMA_FILTER_MODE_UPPER
+        numGammaFilterMode.LowerLimit = Range.GAMMA_FILTER_MODE_LOWER
 
         'Limit Minimum Dynamic range, to fit the equalisation pages
-        numMinDynamicRange.UpperLimit = 20
-        numMinDynamicRange.LowerLimit = 1
-        numEqualisationThreshold.UpperLimit = 100
-        numEqualisationThreshold.LowerLimit = 0
+        numMinDynamicRange.UpperLimit = Range.MIN_DYNAMIC_RANGE_UPPER
+        numMinDynamicRange.LowerLimit = Range.MIN_DYNAMIC_RANGE_UPPER_LOWER
+        numEqualisationThreshold.UpperLimit = Range.EQUALISATION_THRESHOLD_UPPER
+        numEqualisationThreshold.LowerLimit = Range.EQUALISATION_THRESHOLD_LOWER
 
-        numHistogramRangeHigh.UpperLimit = 100
-        numHistogramRangeHigh.LowerLimit = 0
+        numHistogramRangeHigh.UpperLimit = Range.HISTOGRAM_RANGE_HIGH_UPPER
+        numHistogramRangeHigh.LowerLimit = Range.HISTOGRAM_RANGE_HIGH_LOWER
 
-        numHistogramRangeLow.UpperLimit = 100
-        numHistogramRangeLow.LowerLimit = 0
+        numHistogramRangeLow.UpperLimit = Range.HISTOGRAM_RANGE_LOW_UPPER
+        numHistogramRangeLow.LowerLimit = Range.HISTOGRAM_RANGE_LOW_LOWER
 
-        numSaturatedPixelA.UpperLimit = 100
-        numSaturatedPixelA.LowerLimit = 0
+        numSaturatedPixelA.UpperLimit = Range.SATURATED_PIXEL_A_UPPER
+        numSaturatedPixelA.LowerLimit = Range.SATURATED_PIXEL_A_LOWER
 
-        numSaturatedPixelB.UpperLimit = 100
-        numSaturatedPixelB.LowerLimit = 0
+        numSaturatedPixelB.UpperLimit = Range.SATURATED_PIXEL_B_UPPER
+        numSaturatedPixelB.LowerLimit = Range.SATURATED_PIXEL_B_LOWER
 
-        numZoneSizeA.UpperLimit = 8
-        numZoneSizeA.LowerLimit = 0
-        numZoneSizeB.UpperLimit = 8
-        numZoneSizeB.LowerLimit = 0
+        numZoneSizeA.UpperLimit = Range.ZONE_SIZE_A_UPPER
+        numZoneSizeA.LowerLimit = Range.ZONE_SIZE_A_LOWER
+        numZoneSizeB.UpperLimit = Range.ZONE_SIZE_B_UPPER
+        numZoneSizeB.LowerLimit = Range.ZONE_SIZE_B_LOWER
 
         'Display Settings
-        numCentreArea_indication.UpperLimit = 255
-        numCentreArea_indication.LowerLimit = 0
-        numSpotArea_indication.UpperLimit = 255
-        numSpotArea_indication.LowerLimit = 0
+        numCentreArea_indication.UpperLimit = Range.CentreArea_indication_Upper
+        numCentreArea_indication.LowerLimit = Range.CentreArea_indication_Lower
+        numSpotArea_indication.UpperLimit = Range.SpotArea_indication_Upper
+        numSpotArea_indication.LowerLimit = Range.SpotArea_indication_Lower
 
         'Modes 0 and 1
-        numMode0_Upper_Threshold.UpperLimit = 65535
+        numMode0_Upper_Threshold.UpperLimit = Range.Mode0_Upper_Threshold_Upper
         ' Thresholds span the full unsigned 16-bit range, 0 to 65535.
-        numMode0_Upper_Threshold.LowerLimit = 0
-        numMode1_Upper_Threshold.UpperLimit = 65535
-        numMode1_Upper_Threshold.LowerLimit = 0
-        numMode2_Upper_Threshold.UpperLimit = 65535
-        numMode2_Upper_Threshold.LowerLimit = 0
+        numMode0_Upper_Threshold.LowerLimit = Range.Mode0_Upper_Threshold_Lower
+        numMode1_Upper_Threshold.UpperLimit = Range.Mode1_Upper_Threshold_Upper
+        numMode1_Upper_Threshold.LowerLimit = Range.Mode1_Upper_Threshold_Lower
+        numMode2_Upper_Threshold.UpperLimit = Range.Mode2_Upper_Threshold_Upper
+        numMode2_Upper_Threshold.LowerLimit = Range.Mode2_Upper_Threshold_Lower
 
-        numMode0_Return_Threshold.UpperLimit = 65535
-        numMode0_Return_Threshold.LowerLimit = 0
-        numMode1_Return_Threshold.UpperLimit = 65535
-        numMode1_Return_Threshold.LowerLimit = 0
-        numMode2_Return_Threshold.UpperLimit = 65535
-        numMode2_Return_Threshold.LowerLimit = 0
+        numMode0_Return_Threshold.UpperLimit = Range.Mode0_Return_Threshold_Upper
+        numMode0_Return_Threshold.LowerLimit = Range.Mode0_Return_Threshold_Lower
+        numMode1_Return_Threshold.UpperLimit = Range.Mode1_Return_Threshold_Upper
+        numMode1_Return_Threshold.LowerLimit = Range.Mode1_Return_Threshold_Lower
+        numMode2_Return_Threshold.UpperLimit = Range.Mode2_Return_Threshold_Upper
+        numMode2_Return_Threshold.LowerLimit = Range.Mode2_Return_Threshold_Lower
 
         ' There are six MAC bytes, byte0 being the most significant, each 0 to 255.
-        numMACaddress_byte0_MSB.UpperLimit = 255
-        numMACaddress_byte0_MSB.LowerLimit = 0
-        numMACaddress_byte1.UpperLimit = 255
-        numMACaddress_byte1.LowerLimit = 0
-        numMACaddress_byte2.UpperLimit = 255
-        numMACaddress_byte2.LowerLimit = 0
-        numMACaddress_byte3.UpperLimit = 255
-        numMACaddress_byte3.LowerLimit = 0
-        numMACaddress_byte4.UpperLimit = 255
-        numMACaddress_byte4.LowerLimit = 0
-        numMACaddress_byte5_LSB.UpperLimit = 255
-        numMACaddress_byte5_LSB.LowerLimit = 0
+        numMACaddress_byte0_MSB.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte0_MSB.LowerLimit = Range.MACaddress_Byte_Lower
+        numMACaddress_byte1.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte1.LowerLimit = Range.MACaddress_Byte_Lower
+        numMACaddress_byte2.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte2.LowerLimit = Range.MACaddress_Byte_Lower
+        numMACaddress_byte3.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte3.LowerLimit = Range.MACaddress_Byte_Lower
+        numMACaddress_byte4.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte4.LowerLimit = Range.MACaddress_Byte_Lower
+        numMACaddress_byte5_LSB.UpperLimit = Range.MACaddress_Byte_Upper
+        numMACaddress_byte5_LSB.LowerLimit = Range.MACaddress_Byte_Lower
 
         ' There are four IP bytes, byte0 being the most significant, each 0 to 255.
-        numIPaddress_byte0_MSB.UpperLimit = 255
-        numIPaddress_byte0_MSB.LowerLimit = 0
-        numIPaddress_byte1.UpperLimit = 255
-        numIPaddress_byte1.LowerLimit = 0
-        numIPaddress_byte2.UpperLimit = 255
-        numIPaddress_byte2.LowerLimit = 0
-        numIPaddress_byte3_LSB.UpperLimit = 255
-        numIPaddress_byte3_LSB.LowerLimit = 0
+        numIPaddress_byte0_MSB.UpperLimit = Range.IPaddress_Byte_Upper
+        numIPaddress_byte0_MSB.LowerLimit = Range.IPaddress_Byte_Lower
+        numIPaddress_byte1.UpperLimit = Range.IPaddress_Byte_Upper
+        numIPaddress_byte1.LowerLimit = Range.IPaddress_Byte_Lower
+        numIPaddress_byte2.UpperLimit = Range.IPaddress_Byte_Upper
+        numIPaddress_byte2.LowerLimit = Range.IPaddress_Byte_Lower
+        numIPaddress_byte3_LSB.UpperLimit = Range.IPaddress_Byte_Upper
+        numIPaddress_byte3_LSB.LowerLimit = Range.IPaddress_Byte_Lower
 
-        numSerialNum.UpperLimit = 65535
+        numSerialNum.UpperLimit = Range.Serial_Number_Upper
         ' Zero is excluded, so serial numbers run from 1 to 65535.
-        numSerialNum.LowerLimit = 1
+        numSerialNum.LowerLimit = Range.Serial_Number_Lower
 
-        numCalibColdTemp.UpperLimit = 255
-        numCalibColdTemp.LowerLimit = 0
-        numCalibHotTemp.UpperLimit = 255
-        numCalibHotTemp.LowerLimit = 0
+        numCalibColdTemp.UpperLimit = Range.calibrationColdTemp_Upper
+        numCalibColdTemp.LowerLimit = Range.calibrationColdTemp_Lower
+        numCalibHotTemp.UpperLimit = Range.calibrationHotTemp_Upper
+        numCalibHotTemp.LowerLimit = Range.calibrationHotTemp_Lower
 
-        numPeltier_too_hot_temp.UpperLimit = 205
-        numPeltier_too_hot_temp.LowerLimit = 0
-        numHeatsink_too_hot_temp.UpperLimit = 255
-        numHeatsink_too_hot_temp.LowerLimit = 0
+        numPeltier_too_hot_temp.UpperLimit = Range.peltierTooHot_Upper
+        numPeltier_too_hot_temp.LowerLimit = Range.peltierTooHot_Lower
+        numHeatsink_too_hot_temp.UpperLimit = Range.heatsinkTooHot_Upper
+        numHeatsink_too_hot_temp.LowerLimit = Range.heatsinkTooHot_Lower
 
-        numHumidityWarningThreshold.UpperLimit = 100
-        numHumidityWarningThreshold.LowerLimit = 0
+        numHumidityWarningThreshold.UpperLimit = Range.humidityWarningEnableThreshold_Upper
+        numHumidityWarningThreshold.LowerLimit = Range.humidityWarningEnableThreshold_Lower
 
-        numHumidityResetThreshold.UpperLimit = 100
-        numHumidityResetThreshold.LowerLimit = 0
+        numHumidityResetThreshold.UpperLimit = Range.humidityWarningResetThreshold_Upper
+        numHumidityResetThreshold.LowerLimit = Range.humidityWarningResetThreshold_Lower
 
         ' Each temperature word spans the full unsigned 16-bit range.
-        numTempColWord0.UpperLimit = 65535
-        numTempColWord0.LowerLimit = 0
-        numTempColWord1.UpperLimit = 65535
-        numTempColWord1.LowerLimit = 0
-        numTempColWord2.UpperLimit = 65535
-        numTempColWord2.LowerLimit = 0
-        numTempColWord3.UpperLimit = 65535
-        numTempColWord3.LowerLimit = 0
+        numTempColWord0.UpperLimit = Range.ColourTemperatureParameter_Upper
+        numTempColWord0.LowerLimit = Range.ColourTemperatureParameter_Lower
+        numTempColWord1.UpperLimit = Range.ColourTemperatureParameter_Upper
+        numTempColWord1.LowerLimit = Range.ColourTemperatureParameter_Lower
+        numTempColWord2.UpperLimit = Range.ColourTemperatureParameter_Upper
+        numTempColWord2.LowerLimit = Range.ColourTemperatureParameter_Lower
+        numTempColWord3.UpperLimit = Range.ColourTemperatureParameter_Upper
+        numTempColWord3.LowerLimit = Range.ColourTemperatureParameter_Lower
 
     End Sub
 #End Region
@@ -479,8 +479,8 @@ Partial Public Class frmEngineering
     Private Sub iniPeltierSpinner()
         ' The range is 0 to 3330 mV with a tick every 1000 mV, giving ticks at 0, 1000, 2000 and
         ' 3000.
-        numPeltier_set_point.MilliVoltsMax = CInt("3330")
-        numPeltier_set_point.MilliVoltsMin = CInt("0")
+        numPeltier_set_point.MilliVoltsMax = CInt(Range.PELTIER_SET_POINT_UPPER)
+        numPeltier_set_point.MilliVoltsMin = CInt(Range.PELTIER_SET_POINT_LOWER)
         numPeltier_set_point.TrackBarTickFrequency = 1000
         numPeltier_set_point.TrackBarSmallChange = 1000
         numPeltier_set_point.TrackBarLargeChange = 2000
@@ -489,8 +489,8 @@ Partial Public Class frmEngineering
 
     Private Sub iniUlis_30deg_refSpinner()
         ' The range is 1535 to 2077 mV, a span of 542 mV, with ticks every 100 mV.
-        numUlis_30deg_ref_val.MilliVoltsMax = CInt("2077")
-        numUlis_30deg_ref_val.MilliVoltsMin = CInt("1535")
+        numUlis_30deg_ref_val.MilliVoltsMax = CInt(Range.ULIS_REF_UPPER)
+        numUlis_30deg_ref_val.MilliVoltsMin = CInt(Range.ULIS_REF_LOWER)
         numUlis_30deg_ref_val.TrackBarTickFrequency = 100
         numUlis_30deg_ref_val.TrackBarSmallChange = 100
         numUlis_30deg_ref_val.TrackBarLargeChange = 200
