@@ -1,5 +1,7 @@
 Imports System
 Imports System.Data
+Imports System.Data.SqlClient
+Imports System.Data.OleDb
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports TicControlLibrary
@@ -163,7 +165,6 @@ Partial Public Class frmEngineering
 		Dim datacvtStates As ArrayList
 		Dim GainReg As Byte
 		Dim IntegrationReg As Integer
-		Dim RAMMode3 As Integer
 
 		modeParams = New ModeParameters
 		datacvtStates = New ArrayList
@@ -200,18 +201,17 @@ Partial Public Class frmEngineering
 					' written to modes 0, 1 and 2.
 					IntegrationReg = datacvtStates(5) << 16
 					IntegrationReg = IntegrationReg Or datacvtStates(6)
-					RAMMode3 = IntegrationReg
 					' Each mode gets its own FID, skimming and gain values. The Peltier set point
 					' and the integration word are the same for all three modes.
-					Notify.TicCmdObj.setModeSettings(0, FidMode0.Counts, SkimMode0.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(0, FidMode0.Counts, SkimMode0.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(1, datacvtStates)
 					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode1ModesTab.Text)
-					Notify.TicCmdObj.setModeSettings(1, FidMode1.Counts, SkimMode1.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(1, FidMode1.Counts, SkimMode1.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 					datacvtStates.Clear()
 					Notify.TicCmdObj.getModeSettings(2, datacvtStates)
 					GainReg = common.getFpgaRegB(datacvtStates, cmbGainMode2ModesTab.Text)
-					Notify.TicCmdObj.setModeSettings(2, FidMode2.Counts, SkimMode2.Counts, RAMMode3, numPeltier_set_point.Counts, GainReg)
+					Notify.TicCmdObj.setModeSettings(2, FidMode2.Counts, SkimMode2.Counts, IntegrationReg, numPeltier_set_point.Counts, GainReg)
 				End If
 
 				' FID and skimming values are written for all four modes here on every model. On
@@ -237,7 +237,7 @@ Partial Public Class frmEngineering
 			Cursor.Current = Cursors.Default
 			' A NAK reason means the camera rejected a value, so it is reported as out of range.
 			' Any other reason shows the full exception text.
-			If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+			If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 				MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 			Else
 				MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
@@ -256,7 +256,7 @@ Partial Public Class frmEngineering
 			TicMessage.PopupMsgBox("Settings successfully applied to the Camera.", 1000)
 		Catch ex As SiLabsException
 			Cursor.Current = Cursors.Default
-			If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+			If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 				MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 			Else
 				MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
@@ -356,7 +356,7 @@ Partial Public Class frmEngineering
 				readDspSettings(Nothing)
 				TicMessage.PopupMsgBox("Settings successfully applied to the Camera.", 1000)
 			Catch ex As SiLabsException
-				If (CType(ex, SiLabsException).getReason = SiLabsException.Reason.NAK_RECEIVED) Then
+				If (ex.getReason = SiLabsException.Reason.NAK_RECEIVED) Then
 					MsgBox("Value out of range.", MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))
 				Else
 					MsgBox(ex.ToString, MsgBoxStyle.Exclamation, LocRM.GetString("MsgBoxStandardErrorHeader"))

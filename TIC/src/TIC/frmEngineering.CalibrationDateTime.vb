@@ -28,8 +28,8 @@ Partial Public Class frmEngineering
                 Return
             End If
             'Check values are in steps of 2
-            If (numDynCalRate1.Value Mod 2 <> 0) Or (numDynCalRate2.Value Mod 2 <> 0) Or (numDynCalRate3.Value Mod 2 <> 0) Or (numDynCalRate4.Value Mod 2 <> 0) Then
-                btnUpdateDynCalRate.BalloonTitle = "Cannot Proceed Rate(s) must be in steps of " & 2.ToString & " only"
+            If (numDynCalRate1.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate2.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate3.Value Mod DYNAMIC_RATE_STEPS <> 0) Or (numDynCalRate4.Value Mod DYNAMIC_RATE_STEPS <> 0) Then
+                btnUpdateDynCalRate.BalloonTitle = "Cannot Proceed Rate(s) must be in steps of " & DYNAMIC_RATE_STEPS.ToString & " only"
                 btnUpdateDynCalRate.BalloonContent = "Change appropraite rate(s)."
                 btnUpdateDynCalRate.showBalloonHelp()
                 Return
@@ -37,7 +37,7 @@ Partial Public Class frmEngineering
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
             ' Rates are entered in steps of 2 and sent halved, so 10 goes to the camera as 5; the
             ' parity check above makes every half whole.
-            Notify.TicCmdObj.setDynamicCalRate(numDynCalRate1.Value / 2, numDynCalRate2.Value / 2, numDynCalRate3.Value / 2, numDynCalRate4.Value / 2)
+            Notify.TicCmdObj.setDynamicCalRate(numDynCalRate1.Value / DYNAMIC_RATE_STEPS, numDynCalRate2.Value / DYNAMIC_RATE_STEPS, numDynCalRate3.Value / DYNAMIC_RATE_STEPS, numDynCalRate4.Value / DYNAMIC_RATE_STEPS)
             Windows.Forms.Cursor.Current = Cursors.Default
             TicMessage.PopupMsgBox("Successfully Applied.", 200)
         Catch exc As SiLabsException
@@ -441,13 +441,13 @@ Partial Public Class frmEngineering
         Dim ai As ArrayList
         Dim Count As Integer
         Dim Groups As Integer
-        Dim BreakPoint As String
+        Dim summaryText As String
 
         txtDeadPixelSummary.Clear()
         txtDeadPixelSummary.SelectedText = "DEAD PIXEL SUMMARY " & vbCr & vbCr
         ' The same header goes into the text box and the message text, so the final message box
         ' repeats what was shown.
-        BreakPoint = "DEAD PIXEL SUMMARY " & vbCr & vbCr
+        summaryText = "DEAD PIXEL SUMMARY " & vbCr & vbCr
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -460,17 +460,17 @@ Partial Public Class frmEngineering
             txtDeadPixelSummary.SelectedText = "Dead Pixel Count = " & Count.ToString & vbCr
             txtDeadPixelSummary.SelectedText = "Dead Pixel Groups = " & Groups.ToString
 
-            BreakPoint = BreakPoint & "Count: " & Count.ToString & " Groups: " & Groups.ToString
+            summaryText = summaryText & "Count: " & Count.ToString & " Groups: " & Groups.ToString
 
         Catch SiExc As SiLabsException
             txtDeadPixelSummary.Clear()
             txtDeadPixelSummary.SelectedText = SiExc.ToString
-            BreakPoint = BreakPoint & SiExc.ToString
+            summaryText = summaryText & SiExc.ToString
             Cursor.Current = Cursors.Default
         Finally
             ' Runs on success and failure, so the summary or the error is always shown in a
             ' message box.
-            MsgBox(BreakPoint)
+            MsgBox(summaryText)
         End Try
 
     End Sub
