@@ -239,7 +239,7 @@ Partial Public Class frmEngineering
 
         'Limit Minimum Dynamic range, to fit the equalisation pages
         numMinDynamicRange.UpperLimit = Range.MIN_DYNAMIC_RANGE_UPPER
-        numMinDynamicRange.LowerLimit = 1
+        numMinDynamicRange.LowerLimit = Range.MIN_DYNAMIC_RANGE_LOWER
         numEqualisationThreshold.UpperLimit = Range.EQUALISATION_THRESHOLD_UPPER
         numEqualisationThreshold.LowerLimit = Range.EQUALISATION_THRESHOLD_LOWER
 
