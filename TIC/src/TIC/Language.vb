@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports System.Globalization
-Imports TicControlLibrary.logToFile
 Imports Utilities.Conversion
 
 

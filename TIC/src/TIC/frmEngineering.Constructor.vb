@@ -1,5 +1,4 @@
 Imports TicControlLibrary.TicButton
-Imports TicControlLibrary.TicPictureBox
 Imports System.Math
 Imports Balloon.NET.BalloonHelp
 Imports Microsoft.Win32

@@ -5,10 +5,6 @@ Imports System.IO
 Imports System.IO.Ports
 Imports System.Math
 
-Imports TIC.Utility
-Imports TIC.TicResources
-Imports TIC.EnumData
-Imports TicPP
 
 
 Namespace TIC

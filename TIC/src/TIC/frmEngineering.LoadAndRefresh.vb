@@ -1,11 +1,7 @@
 Imports System.Text
 Imports TicControlLibrary
 Imports Utilities
-Imports TicComms
 Imports System.Runtime.InteropServices
-Imports TIC.Utility
-Imports TIC.DataSources
-Imports TicCommands.SensorStates
 
 Namespace TIC
 

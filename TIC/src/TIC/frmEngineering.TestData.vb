@@ -1,5 +1,4 @@
 Imports Microsoft.Win32
-Imports TIC.SharedMemory
 Imports System.IO
 Imports TicControlLibrary
 Imports Utilities
