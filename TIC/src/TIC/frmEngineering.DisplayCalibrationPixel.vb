@@ -235,7 +235,7 @@ Partial Public Class frmEngineering
 
             ' The histogram overlay is removed before calibrating.
             If userEnabledHistogram Then
-                removeHistorgram()
+                removeHistogram()
             End If
 
             Me.Refresh()
@@ -378,7 +378,7 @@ Partial Public Class frmEngineering
         Dim response As Integer
 
         If userEnabledHistogram Then
-            removeHistorgram()
+            removeHistogram()
         End If
 
         ' Histogram, RTC and kill-pixel modes are left before the save prompt, so they are exited

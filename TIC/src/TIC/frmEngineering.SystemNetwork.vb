@@ -428,9 +428,9 @@ Partial Public Class frmEngineering
         End Try
     End Sub
     Private Sub btnRemoveHistogram_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveHistogram.Click
-        removeHistorgram()
+        removeHistogram()
     End Sub
-    Private Sub removeHistorgram()
+    Private Sub removeHistogram()
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
             Notify.TicCmdObj.histogram(False, True)
