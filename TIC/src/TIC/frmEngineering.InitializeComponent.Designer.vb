@@ -2,7 +2,7 @@ Namespace TIC
 Partial Class frmEngineering
     Inherits System.Windows.Forms.Form
 
-    'Creates and lays out the controls that the other frmEngineering files declare.
+    'Creates and lays out the controls that frmEngineering.designer.vb declares.
     'The TECless models move, resize and bring to front some of them in the constructor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
