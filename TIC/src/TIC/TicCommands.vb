@@ -136,7 +136,6 @@ Namespace TIC
 
             Const MAX_PACKETS As Integer = 4
             Dim rawDataSet As ArrayList = New ArrayList
-            Dim returnedDataSet As TicImage
             Dim frame As TicImage
             Dim packetC1 As Byte
             Dim Q1Q2 As Boolean
