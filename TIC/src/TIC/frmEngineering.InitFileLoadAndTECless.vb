@@ -102,7 +102,7 @@ Partial Public Class frmEngineering
     ' Main window is minimised and hidden while this is running.
     ' Once dialog is closed (i.e. show dialog returns), Main window is restored and un-hidden.</remarks> 
 
-    Private Sub btnNewDspCode_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNewDspCode.Click
+    Private Sub btnNewDspCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNewDspCode.Click
         Dim dsp As New frmDSPupgrade()
         TicMessage.PopupMsgBox("Minimising and Hiding Main Window", 1000)
         Me.WindowState = FormWindowState.Minimized
